@@ -204,8 +204,6 @@ Partial Class frmMT0573
             'LBL:"原価額は税抜"
             lbl原価は税抜額.Visible = True
         End If
-        ' This runs last, so the label always ends up hidden whatever the branches above set.
-        lblTaxName.Visible = False
 
     End Sub
 
