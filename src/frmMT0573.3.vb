@@ -452,7 +452,6 @@ Partial Public Class frmMT0573
         txtTenpo.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex)("CD").ToString
         lblTenpoNM.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex)("NM").ToString
 
-        cboTenpo.Width -= lblTenpoNM.Width
         fncGetDsp_TOKUBAI()
         Call subMF_Index_Get_BaiNM(txtTenpo.Text, cboTOKUBAI)
         Me.txtTOKUBAI.Focus()

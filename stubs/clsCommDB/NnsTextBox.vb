@@ -60,7 +60,7 @@ Namespace NnsTextBox
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             If e.KeyCode = Keys.Enter AndAlso NnsMode = USE_MODE.日付 Then subCompleteDate()
             MyBase.OnKeyDown(e)
-            If e.KeyCode = Keys.Enter AndAlso NnsNextFocus AndAlso Not e.Handled AndAlso Parent IsNot Nothing Then
+            If e.KeyCode = Keys.Enter AndAlso NnsNextFocus AndAlso Not e.Handled AndAlso Focused Then
                 e.SuppressKeyPress = True
                 FindForm().SelectNextControl(Me, True, True, True, True)
             End If

@@ -149,6 +149,23 @@ Public Module TestUi
         Pump()
     End Sub
 
+    ''' <summary>Calls a protected On... method of the control, as the control itself does when the user acts.</summary>
+    Public Sub Fire(ByVal ctl As Object, ByVal strMethod As String, Optional ByVal e As EventArgs = Nothing)
+        ctl.GetType.GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {If(e Is Nothing, GetType(EventArgs), e.GetType)}, Nothing) _
+           .Invoke(ctl, {If(e, EventArgs.Empty)})
+        Pump()
+    End Sub
+
+    ''' <summary>Chooses the row with that code in a list dialog and presses OK.</summary>
+    Public Function ChooseInList(ByVal frm As Form, ByVal strCode As String) As Boolean
+        Dim lvw As ListView = frm.Controls.OfType(Of ListView).First
+        For Each itm As ListViewItem In lvw.Items
+            itm.Selected = (itm.Text = strCode)
+            itm.Checked = (itm.Text = strCode)
+        Next
+        Return ClickButton(frm, "OK")
+    End Function
+
     ''' <summary>Types the text into the box and leaves it, so it is validated as on the screen.</summary>
     Public Sub Enter(ByVal ctl As Control, ByVal strText As String)
         ctl.Focus()
