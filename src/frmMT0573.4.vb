@@ -360,6 +360,21 @@ Partial Public Class frmMT0573
         '消費税伝票区分
         '（売上区分：１伝票全部同じ）
         gudtEtc(intMRow + 1).intTax = udtSYOHN.mintURITAX
+        ' 部門(税率の取得用)と再表示・取消用の商品情報
+        With gudtEtc(intMRow + 1)
+            .intBumon = udtSYOHN.mintBUMON
+            .strJAN_NM = udtSYOHN.mstrNM
+            .intMaker = udtSYOHN.mintMAKER
+            .strHinban = udtSYOHN.mstrHINBAN
+            .intColor = udtSYOHN.mintCOLONO
+            .intSize = udtSYOHN.mintSIZENO
+            .intClass = udtSYOHN.mintCLASS
+            .decDKIN_SYOHN = udtSYOHN.mdecDKIN
+            .decUKIN_SYOHN = udtSYOHN.mdecUKIN
+            .decDKINS_SYOHN = udtSYOHN.mdecDKINS
+            .decUKINS_SYOHN = udtSYOHN.mdecUKINS
+            .decTEIKA_SYOHN = udtSYOHN.mdecTEIKA
+        End With
 
         ' New prices start equal to the master prices. The BEFOR_ fields keep the master values as
         ' they were when the code was entered.

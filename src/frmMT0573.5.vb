@@ -119,7 +119,8 @@ Partial Public Class frmMT0573
                     .decUKIN = 0 '登録時は未設定
                     .decDKINS = gudtEtc(intRow_read).decDKINS_SYOHN
                     .decUKINS = 0 '登録時は未設定
-                    .intchkDelete = enmRowDelete.none
+                    ' 部門が無く税区分 9 のままの行は対象外のまま
+                    .intchkDelete = IIf(gudtEtc(i).intTax = 9, enmRowDelete.delete, enmRowDelete.none)
                     .decBEFOR_DKIN = gudtEtc(intRow_read).decDKIN_SYOHN
                     .decBEFOR_UKIN = gudtEtc(intRow_read).decUKIN_SYOHN
                     .decBEFOR_TEIKA = gudtEtc(intRow_read).decTEIKA_SYOHN

@@ -846,7 +846,7 @@ Partial Public Class frmMT0573
             '    ---- 対象価格　特売価格　をセット
             If rbn定価.Checked Then
                 curPrice = mrsMEISAI(i, "TEIKA").Value
-                int部門CD = gudtEtc(i).intBumon    '--部門CD
+                int部門CD = gudtEtc(i + 1).intBumon    '--部門CD
 
             Else
                 curPrice = mrsMEISAI(i, "UKIN").Value

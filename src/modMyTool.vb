@@ -359,8 +359,6 @@ Module modMyTool
         ' bad code.
         If strMSG <> "" AndAlso Not blnChk_Cancel Then
 
-            strMSG = "商品コードのチェックディジット エラー"
-
             System.Windows.Forms.MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
 

@@ -167,7 +167,7 @@ Namespace frmMT2_SYOHN_SELECT
         Public mblnMultiSelect As Boolean
         Public mbln初期表示 As Boolean
         Public rbn定価 As New RadioButton With {.Text = "定価", .Location = New Point(300, 10), .AutoSize = True}
-        Public rbn売単価 As New RadioButton With {.Text = "売単価", .Location = New Point(370, 10), .AutoSize = True}
+        Public rbn売単価 As New RadioButton With {.Text = "売単価", .Location = New Point(390, 10), .AutoSize = True}
         Public mblnOutFlag As Boolean
         Public mudtOutSYOHN() As OutSYOHN
         Public mintOutSYOHN_Max As Integer

@@ -156,12 +156,12 @@ Public Module TestUi
         Pump()
     End Sub
 
-    ''' <summary>Chooses the row with that code in a list dialog and presses OK.</summary>
-    Public Function ChooseInList(ByVal frm As Form, ByVal strCode As String) As Boolean
+    ''' <summary>Chooses the rows with those codes in a list dialog and presses OK.</summary>
+    Public Function ChooseInList(ByVal frm As Form, ByVal ParamArray strCodes() As String) As Boolean
         Dim lvw As ListView = frm.Controls.OfType(Of ListView).First
         For Each itm As ListViewItem In lvw.Items
-            itm.Selected = (itm.Text = strCode)
-            itm.Checked = (itm.Text = strCode)
+            itm.Selected = strCodes.Contains(itm.Text)
+            itm.Checked = strCodes.Contains(itm.Text)
         Next
         Return ClickButton(frm, "OK")
     End Function
