@@ -239,6 +239,7 @@ Partial Public Class frmMT0573
                             End If
 
                             gudtMeisai(intCnt).lngJAN = gobjSYOHN.mudtSYOHN(0).mlngCD
+                            gudtMeisai(intCnt).intSTRDATE = fncCheck_CInt(txtSDate.Text)
                             gudtMeisai(intCnt).decDKIN = gobjSYOHN.mudtSYOHN(0).mdecDKIN
                             gudtMeisai(intCnt).decDKINS = gobjSYOHN.mudtSYOHN(0).mdecDKINS
                         End With

@@ -23,6 +23,13 @@ Public Module TestUi
         End Get
     End Property
 
+    ''' <summary>Where F5 looks for HtBaihen.dat: beside the program that was started (here the test runner).</summary>
+    Public ReadOnly Property HandyDir As String
+        Get
+            Return IO.Path.Combine(Application.StartupPath, "Handy")
+        End Get
+    End Property
+
     ''' <summary>Runs the body on the UI thread with fresh data and settings.</summary>
     Public Sub Run(ByVal body As Action)
         If mthdUi Is Nothing Then
@@ -60,7 +67,7 @@ Public Module TestUi
         For Each strFile As String In {"Handy_B.xml"}
             IO.File.Delete(IO.Path.Combine(AppDir, "INI", strFile))
         Next
-        If IO.Directory.Exists(IO.Path.Combine(AppDir, "Handy")) Then IO.Directory.Delete(IO.Path.Combine(AppDir, "Handy"), True)
+        If IO.Directory.Exists(HandyDir) Then IO.Directory.Delete(HandyDir, True)
         Dim objDB As New clsCommDB.mclsCommDB
         objDB.mcnnMate.Open()
         For Each strFile As String In {"schema.sql", "sample.sql"}
