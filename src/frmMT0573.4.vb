@@ -530,10 +530,7 @@ Partial Public Class frmMT0573
                 'DKIN
                 'UKIN
                 Debug.WriteLine(gudtMeisai(intRow).intSTRDATE.ToString)
-                ' This test uses "<", so a start date of today shows master prices for DKIN and
-                ' UKIN and overwrites the stored before-prices, while TEIKA above kept the stored
-                ' value. Only past start dates keep all stored before-prices.
-                If gudtMeisai(intRow).intSTRDATE < CInt(Now.ToString("yyyyMMdd")) Then
+                If gudtMeisai(intRow).intSTRDATE <= CInt(Now.ToString("yyyyMMdd")) Then
                     mrsMEISAI.Item(intRowWork, "DKIN").Value = gudtMeisai(intRow).decBEFOR_DKIN
                     mrsMEISAI.Item(intRowWork, "UKIN").Value = gudtMeisai(intRow).decBEFOR_UKIN
                     mrsMEISAI.Item(intRowWork, "TEIKA").Value = gudtMeisai(intRow).decBEFOR_TEIKA

@@ -32,11 +32,11 @@ Partial Class frmMT0573_設定
         Me.btn中止.Text = "中止"
         'frmMT0573_設定
         Me.CancelButton = Me.btn中止
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.ClientSize = New System.Drawing.Size(816, 192)
         Me.ControlBox = False
         Me.Controls.Add(Me.btn保存)
         Me.Controls.Add(Me.btn中止)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Name = "frmMT0573_設定"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "画面項目の設定"

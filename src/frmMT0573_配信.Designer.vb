@@ -45,13 +45,13 @@ Partial Class frmMT0573_配信
         Me.btn中止.Text = "中止"
         'frmMT0573_配信
         Me.CancelButton = Me.btn中止
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.ClientSize = New System.Drawing.Size(320, 318)
         Me.ControlBox = False
         Me.Controls.Add(Me.lblMsg)
         Me.Controls.Add(Me.clbTenpo)
         Me.Controls.Add(Me.btn実行)
         Me.Controls.Add(Me.btn中止)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Name = "frmMT0573_配信"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "配信店舗選択"

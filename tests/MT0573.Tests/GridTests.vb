@@ -6,12 +6,12 @@ Public Class GridTests
     Friend Const JAN_TEA As String = "4900000000016"      '食品 8%, 定価 150, 売単価 128
     Friend Const JAN_SHIRT As String = "4900000000023"    '衣料 10%, 定価 2000, 売単価 1800
 
-    ''' <summary>Store 101, new number 5 dated in 5 days: 新規 with its blank row.</summary>
-    Friend Shared Function NewSlip() As frmMT0573
+    ''' <summary>Store 101, a new number (5) dated in some days (5): 新規 with its blank row.</summary>
+    Friend Shared Function NewSlip(Optional ByVal intDays As Integer = 5, Optional ByVal strNo As String = "5") As frmMT0573
         Dim frm As frmMT0573 = OpenMain()
-        Enter(frm.txtTOKUBAI, "5")
+        Enter(frm.txtTOKUBAI, strNo)
         Enter(frm.txtTOKUBAI_NM, "テスト売変")
-        frm.txtSDate.Text = Date.Today.AddDays(5).ToString("yyyyMMdd")
+        frm.txtSDate.Text = Date.Today.AddDays(intDays).ToString("yyyyMMdd")
         Key(frm.txtSDate, Keys.Enter)
         Return frm
     End Function
