@@ -63,7 +63,9 @@ Public Module TestUi
         Messages.Clear()
         mqueAnswer.Clear()
         MT0573.modMT0573.gobjCommDB = Nothing
-        IO.File.Copy(IO.Path.Combine(AppDir, "db", "CommDB.xml"), IO.Path.Combine(AppDir, "INI", "CommDB.xml"), True)
+        For Each strFile As String In {"CommDB.xml", "MT0573_予約入力.xml"}
+            IO.File.Copy(IO.Path.Combine(AppDir, "db", strFile), IO.Path.Combine(AppDir, "INI", strFile), True)
+        Next
         For Each strFile As String In {"Handy_B.xml"}
             IO.File.Delete(IO.Path.Combine(AppDir, "INI", strFile))
         Next
