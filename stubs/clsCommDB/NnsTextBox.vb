@@ -10,8 +10,6 @@ Namespace NnsTextBox
 
         Public Enum CHAR_MODE
             全て
-            半角
-            全角
         End Enum
 
         Public Enum USE_MODE
