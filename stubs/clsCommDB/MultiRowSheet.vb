@@ -412,7 +412,7 @@ Namespace GrapeCity.Win.ElTabelle
                 Return True
             End If
             If mintRow >= 0 AndAlso mintCol >= 0 Then
-                If mblnEditing Then mlstRows(mintRow)(mintCol) = fncParse(mintCol, mtxtEdit.Text)
+                subCommitEdit()
                 Dim e As New MLeaveCellEventArgs
                 RaiseEvent LeaveCell(Me, e)
                 If e.Cancel Then
@@ -450,9 +450,14 @@ Namespace GrapeCity.Win.ElTabelle
             End If
         End Sub
 
+        ''' <summary>Puts the text being edited into the current cell's value.</summary>
+        Private Sub subCommitEdit()
+            If mblnEditing AndAlso mintRow >= 0 AndAlso mintRow < mlstRows.Count Then mlstRows(mintRow)(mintCol) = fncParse(mintCol, mtxtEdit.Text)
+        End Sub
+
         Private Sub subEndEdit(ByVal blnCommit As Boolean)
             If Not mblnEditing Then Exit Sub
-            If blnCommit AndAlso mintRow >= 0 AndAlso mintRow < mlstRows.Count Then mlstRows(mintRow)(mintCol) = fncParse(mintCol, mtxtEdit.Text)
+            If blnCommit Then subCommitEdit()
             mblnEditing = False
             Dim blnFocus As Boolean = mtxtEdit.Focused
             mtxtEdit.Visible = False
@@ -564,7 +569,7 @@ Namespace GrapeCity.Win.ElTabelle
         End Sub
 
         Private Sub mtxtEdit_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles mtxtEdit.Leave
-            If mblnEditing AndAlso mintRow >= 0 Then mlstRows(mintRow)(mintCol) = fncParse(mintCol, mtxtEdit.Text)
+            subCommitEdit()
         End Sub
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
