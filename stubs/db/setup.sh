@@ -6,7 +6,13 @@ set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 ver=$(ls /usr/lib/postgresql | sort -n | tail -n 1)
 pg_lsclusters -h | grep -q "^$ver main" || pg_createcluster "$ver" main
-pg_ctlcluster "$ver" main status >/dev/null 2>&1 || pg_ctlcluster "$ver" main start
+# waits until the server takes connections: one still shutting down (the end of an earlier run) is started again
+ready() { pg_isready -q -h /var/run/postgresql -p 5432; }
+for _ in $(seq 60); do
+    ready && break
+    pg_ctlcluster "$ver" main start >/dev/null 2>&1 || sleep 1
+done
+ready || { tail -n 20 "/var/log/postgresql/postgresql-$ver-main.log" >&2; exit 1; }
 as_pg() { runuser -u postgres -- psql -q -v ON_ERROR_STOP=1 "$@"; }
 [ "$(as_pg -tAc "SELECT 1 FROM pg_roles WHERE rolname = 'mt0573'")" = 1 ] || as_pg -c "CREATE ROLE mt0573 LOGIN PASSWORD 'mt0573'"
 if [ "$(as_pg -tAc "SELECT 1 FROM pg_database WHERE datname = 'mt0573'")" != 1 ]; then
