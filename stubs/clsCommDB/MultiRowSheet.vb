@@ -613,39 +613,35 @@ Namespace GrapeCity.Win.ElTabelle
             Dim sfC As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
             Dim sfL As New StringFormat With {.LineAlignment = StringAlignment.Center}
             Dim sfR As New StringFormat With {.Alignment = StringAlignment.Far, .LineAlignment = StringAlignment.Center}
-            Dim fore As Color = If(Enabled, ForeColor, SystemColors.GrayText)
-            For intCol As Integer = 0 To mTemplate.Cells.Count - 1
-                Dim r As Rectangle = fncCellRect(mintTop - 1, intCol)
-                g.FillRectangle(SystemBrushes.Control, r)
-                g.DrawRectangle(SystemPens.ControlDark, r)
-                g.DrawString(mlstColCaptions(intCol), Font, SystemBrushes.ControlText, r, sfC)
-            Next
-            For intRow As Integer = mintTop To Math.Min(mlstRows.Count, mintTop + fncVisibleRows()) - 1
-                Dim rh As New Rectangle(0, ROW_HEIGHT * (intRow - mintTop + 1), ROW_HEADER_WIDTH, ROW_HEIGHT)
-                g.FillRectangle(SystemBrushes.Control, rh)
-                g.DrawRectangle(SystemPens.ControlDark, rh)
-                g.DrawString(mlstRowCaptions(intRow), Font, SystemBrushes.ControlText, rh, sfC)
-                Dim back As Color = Color.White
-                If AlternateMRowColor AndAlso MRowColorPattern IsNot Nothing Then back = MRowColorPattern(intRow Mod MRowColorPattern.Length)
+            Using brFore As New SolidBrush(If(Enabled, ForeColor, SystemColors.GrayText)), brBack As New SolidBrush(Color.White)
                 For intCol As Integer = 0 To mTemplate.Cells.Count - 1
-                    Dim r As Rectangle = fncCellRect(intRow, intCol)
-                    Using br As New SolidBrush(back)
-                        g.FillRectangle(br, r)
-                    End Using
-                    g.DrawRectangle(Pens.Silver, r)
-                    Dim v As Object = mlstRows(intRow)(intCol)
-                    Select Case mTemplate.Cells(intCol).Kind
-                        Case "C"
+                    Dim r As Rectangle = fncCellRect(mintTop - 1, intCol)
+                    g.FillRectangle(SystemBrushes.Control, r)
+                    g.DrawRectangle(SystemPens.ControlDark, r)
+                    g.DrawString(mlstColCaptions(intCol), Font, SystemBrushes.ControlText, r, sfC)
+                Next
+                For intRow As Integer = mintTop To Math.Min(mlstRows.Count, mintTop + fncVisibleRows()) - 1
+                    Dim rh As New Rectangle(0, ROW_HEIGHT * (intRow - mintTop + 1), ROW_HEADER_WIDTH, ROW_HEIGHT)
+                    g.FillRectangle(SystemBrushes.Control, rh)
+                    g.DrawRectangle(SystemPens.ControlDark, rh)
+                    g.DrawString(mlstRowCaptions(intRow), Font, SystemBrushes.ControlText, rh, sfC)
+                    brBack.Color = Color.White
+                    If AlternateMRowColor AndAlso MRowColorPattern IsNot Nothing Then brBack.Color = MRowColorPattern(intRow Mod MRowColorPattern.Length)
+                    For intCol As Integer = 0 To mTemplate.Cells.Count - 1
+                        Dim r As Rectangle = fncCellRect(intRow, intCol)
+                        g.FillRectangle(brBack, r)
+                        g.DrawRectangle(Pens.Silver, r)
+                        Dim v As Object = mlstRows(intRow)(intCol)
+                        If mTemplate.Cells(intCol).Kind = "C" Then
                             ControlPaint.DrawCheckBox(g, r.X + (r.Width - 14) \ 2, r.Y + 4, 14, 14, _
                                 If(v IsNot Nothing AndAlso CBool(v), ButtonState.Checked, ButtonState.Normal))
-                        Case "N"
-                            g.DrawString(fncFormat(intCol, v), Font, New SolidBrush(fore), r, sfR)
-                        Case Else
-                            g.DrawString(fncFormat(intCol, v), Font, New SolidBrush(fore), r, sfL)
-                    End Select
-                    If intRow = mintRow AndAlso intCol = mintCol Then g.DrawRectangle(Pens.Blue, r.X + 1, r.Y + 1, r.Width - 2, r.Height - 2)
+                        Else
+                            g.DrawString(fncFormat(intCol, v), Font, brFore, r, If(mTemplate.Cells(intCol).Kind = "N", sfR, sfL))
+                        End If
+                        If intRow = mintRow AndAlso intCol = mintCol Then g.DrawRectangle(Pens.Blue, r.X + 1, r.Y + 1, r.Width - 2, r.Height - 2)
+                    Next
                 Next
-            Next
+            End Using
         End Sub
     End Class
 End Namespace

@@ -76,7 +76,7 @@ Namespace cntFkeyPanel
         End Function
 
         Private Sub subKey_Click(ByVal sender As Object, ByVal e As EventArgs)
-            cntFkey_Down_Chk(fncIndex(sender) - If(mintLayer = 2, 12, 0))
+            cntFkey_Down_Chk(CInt(CType(sender, Label).Tag))
         End Sub
 
         ''' <summary>1: first layer, 2: second layer, 5: the message line.</summary>
