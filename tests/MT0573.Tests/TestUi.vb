@@ -70,14 +70,9 @@ Public Module TestUi
             IO.File.Delete(IO.Path.Combine(AppDir, "INI", strFile))
         Next
         If IO.Directory.Exists(HandyDir) Then IO.Directory.Delete(HandyDir, True)
-        Dim objDB As New clsCommDB.mclsCommDB
-        objDB.mcnnMate.Open()
         For Each strFile As String In {"schema.sql", "sample.sql"}
-            Using cmd As New Npgsql.NpgsqlCommand(IO.File.ReadAllText(IO.Path.Combine(AppDir, "db", strFile)), objDB.mcnnMate)
-                cmd.ExecuteNonQuery()
-            End Using
+            Sql(IO.File.ReadAllText(IO.Path.Combine(AppDir, "db", strFile)))
         Next
-        objDB.mcnnMate.Close()
         If mtmr Is Nothing Then
             mtmr = New System.Windows.Forms.Timer With {.Interval = 50}
             AddHandler mtmr.Tick, AddressOf subAnswer
