@@ -159,12 +159,12 @@ Partial Public Class frmMT0573
             End Select
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             chkTekiyouSumi = False
-        ElseIf CInt(txtSDate.Text.Replace("/", "")) = CInt(Now.ToString("yyyyMMdd")) Then
+        ElseIf CInt(fcCheckDate(txtSDate.Text).Replace("/", "")) = CInt(Now.ToString("yyyyMMdd")) Then
             With gobjBAIHN
                 .mintKaisya = gintIni会社
                 .mintTenpo = fncCheck_CInt(txtTenpo.Text)
                 .mintCd = fncCheck_CInt(txtTOKUBAI.Text)
-                .mintStartDate = CInt(txtSDate.Text.Replace("/", ""))
+                .mintStartDate = CInt(fcCheckDate(txtSDate.Text).Replace("/", ""))
             End With
             blnRet = gobjBAIHN.FncData_Get_Hist()
             If 0 < gobjBAIHN.mintM_Raed_Max Then  'データ有り

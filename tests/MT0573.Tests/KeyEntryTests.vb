@@ -113,4 +113,20 @@ Public Class KeyEntryTests
                 Assert.False(frm.CntFP.mcntFPintF_FUNC(7))
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ExecutedSlip_TodayTypedShortAtF12_IsNotRunAgain()
+        Run(Sub()
+                Dim frm As frmMT0573 = OpenMain()
+                Enter(frm.txtTOKUBAI, "3")
+                Key(frm.txtTOKUBAI, Keys.Enter)
+                frm.txtSDate.Text = Date8(1)
+                Key(frm.txtSDate, Keys.Enter)
+                Assert.True(frm.mrsMEISAI.Enabled)
+                frm.txtSDate.Text = Date.Today.ToString("MMdd")
+                Key(frm, Keys.F12)
+                Assert.Equal("この売価変更データは実行済みです。再実行はできません。", Messages.Last)
+                Assert.False(frm.mrsMEISAI.Enabled)
+            End Sub)
+    End Sub
 End Class
