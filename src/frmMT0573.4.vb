@@ -107,7 +107,7 @@ Partial Public Class frmMT0573
             Case "NEW_UKIN"
                 '新・売価（税抜・税込）
 
-                fncCell_UKIN(intMRow, mrsMEISAI.ActiveCell.Text)
+                If fncCell_UKIN(intMRow, mrsMEISAI.ActiveCell.Text) = False Then Return False
 
 
             Case "NEW_CLASS"
@@ -376,8 +376,8 @@ Partial Public Class frmMT0573
             .decTEIKA_SYOHN = udtSYOHN.mdecTEIKA
         End With
 
-        ' New prices start equal to the master prices. The BEFOR_ fields keep the master values as
-        ' they were when the code was entered.
+        ' The new cost starts equal to the master cost; the new selling price is left unset, as on
+        ' F7. The BEFOR_ fields keep the master values as they were when the code was entered.
         With gudtMeisai(intMRow + 1)
 
             'JANコード
@@ -388,6 +388,8 @@ Partial Public Class frmMT0573
             .decDKINS = udtSYOHN.mdecDKINS
             'DKIN
             .decDKIN = udtSYOHN.mdecDKIN
+            .decUKIN = 0 '登録時は未設定
+            .decUKINS = 0 '登録時は未設定
             'CLASS
             .intCLASS = udtSYOHN.mintCLASS
             'BEFOR_DKINS

@@ -53,6 +53,10 @@ Public Class GridTests
                 Assert.Equal(1, gudtMeisai(1).intchkDelete)
                 Fire(grid, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, intX, intY, 0))
                 Assert.Equal(0, gudtMeisai(1).intchkDelete)
+
+                ' another product in the row leaves no new selling price of the one before
+                Assert.True(TypeCell(frm, 0, "JAN", JAN_SHIRT))
+                Assert.Equal({0D, 0D, 0D}, {CDec(grid(0, "NEW_UKIN").Value), gudtMeisai(1).decUKIN, gudtMeisai(1).decUKINS})
             End Sub)
     End Sub
 
@@ -86,6 +90,12 @@ Public Class GridTests
                 Assert.Equal(1080D, fncGet税込額(1000D, 0, 20, 20190930))
                 Assert.Equal(1100D, fncGet税込額(1000D, 0, 20, 20191001))
                 Assert.Equal(1000D, fncGet税抜額(1100D, 0, 20, 20191001))
+
+                ' no tax master row for the department: the new selling price is not taken
+                Sql("DELETE FROM taxmf WHERE cd = 2")
+                Assert.True(TypeCell(frm, 2, "JAN", JAN_TEA))
+                Assert.False(TypeCell(frm, 2, "NEW_UKIN", "120"))
+                Assert.Equal("税率の取得失敗。 税率 = 0", Messages.Last)
             End Sub)
     End Sub
 
