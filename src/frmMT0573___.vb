@@ -308,6 +308,7 @@ Partial Public Class frmMT0573
                     Me.mrsMEISAI.KeyAction(GrapeCity.Win.ElTabelle.MKeyAction.EntryMode) 'セルを編集可能にする
                     Me.mrsMEISAI.KeyAction(GrapeCity.Win.ElTabelle.MKeyAction.EnterNextRow)
                 End If
+                frm.Dispose()
                 frm = Nothing
             Case 9 'Fkey 値引額の設定(F9)
                 Call Set値引額()
@@ -682,9 +683,9 @@ Partial Public Class frmMT0573
 
         rtn = gobjBAIHN.FncBAIHN_Insert_Syori(mintTenpo)
 
-        ' Immediate apply runs only when the start date is today and the user answered Yes to the
-        ' earlier question.
-        If dtrRet = DialogResult.Yes Then
+        ' Immediate apply runs only when the start date is today, the user answered Yes to the
+        ' earlier question and the details were registered.
+        If dtrRet = DialogResult.Yes AndAlso rtn Then
             '即時反映を行う
             mblnSokuHanei = True
             fncExec_即時適用(mintTenpo)

@@ -87,4 +87,21 @@ Public Class RegisterTests
                 Assert.Equal({128D, 120D}, {CDec(frm.mrsMEISAI(0, "UKIN").Value), CDec(frm.mrsMEISAI(0, "NEW_UKIN").Value)})
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub FailedRegistration_AppliesNothing()
+        Run(Sub()
+                ' number 6 was applied at store 102 earlier today; now the details cannot be written
+                Sql("INSERT INTO baihn_hist SELECT kaisya, 102, 6, gyo, jan, strdate, dkin, dkins, ukin, ukins, class, chkdelete, befor_dkin, befor_dkins, befor_ukin, befor_ukins, befor_teika, tnmtno, pgmid FROM baihn_hist WHERE cd = 3")
+                Sql("ALTER TABLE baihn ADD CHECK (cd <> 6)")
+                Dim frm As frmMT0573 = GridTests.NewSlip(0, "6")
+                GridTests.TypeCell(frm, 0, "JAN", GridTests.JAN_TEA)
+                GridTests.TypeCell(frm, 0, "NEW_UKIN", "120")
+                AnswerButton("Yes")
+                Answer(Function(f) ChooseStores(f, 101, 102))
+                Key(frm, Keys.F12)
+                Assert.Equal("予約番号 : 6 の登録(削除)に失敗しました。", Messages.Last)
+                Assert.Single(Sql("SELECT * FROM baihn_hist WHERE tenpo = 102 AND cd = 6").Rows)
+            End Sub)
+    End Sub
 End Class
