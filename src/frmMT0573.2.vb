@@ -502,16 +502,16 @@ Partial Public Class frmMT0573
 
         XmlSer = New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
 
-        sRead = New System.IO.StreamReader(strFullPath, System.Text.Encoding.Default)
-        ' The field split and the screen setup run inside this Try, so a short or non-numeric CSV
-        ' entry also ends the program through the End below.
+        ' The file open, the field split and the screen setup run inside this Try, so a missing
+        ' file or a short or non-numeric CSV entry also ends the program through the End below.
         Try
+            sRead = New System.IO.StreamReader(strFullPath, System.Text.Encoding.Default)
             mXml画面定義 = XmlSer.Deserialize(sRead)
             sRead.Close()
             Call subXml_to_項目Data()
             Call sub画面項目セット処理()
         Catch ex As Exception
-            sRead.Close()
+            If sRead IsNot Nothing Then sRead.Close()
 
             Dim strMsg As String
             strMsg = "運用設定情報の取得エラー" + ControlChars.NewLine + "プログラムを終了します"
