@@ -244,22 +244,8 @@ Partial Public Class frmMT0573
                             gudtMeisai(intCnt).decDKINS = gobjSYOHN.mudtSYOHN(0).mdecDKINS
                         End With
                         '-------------------------------------
-                        With gudtEtc(intCnt)
-                            .strJAN_NM = gobjSYOHN.mudtSYOHN(0).mstrNM
-                            .intBumon = gobjSYOHN.mudtSYOHN(0).mintBUMON
-                            .intTax = gobjSYOHN.mudtSYOHN(0).mintURITAX
-                            .intMaker = gobjSYOHN.mudtSYOHN(0).mintMAKER
-                            .strHinban = gobjSYOHN.mudtSYOHN(0).mstrHINBAN
-                            .intColor = gobjSYOHN.mudtSYOHN(0).mintCOLONO
-                            .intSize = gobjSYOHN.mudtSYOHN(0).mintSIZENO
-                            .intClass = gobjSYOHN.mudtSYOHN(0).mintCLASS
-                            gudtMeisai(intCnt).intCLASS = gobjSYOHN.mudtSYOHN(0).mintCLASS
-                            .decDKIN_SYOHN = gobjSYOHN.mudtSYOHN(0).mdecDKIN
-                            .decUKIN_SYOHN = gobjSYOHN.mudtSYOHN(0).mdecUKIN
-                            .decDKINS_SYOHN = gobjSYOHN.mudtSYOHN(0).mdecDKINS
-                            .decUKINS_SYOHN = gobjSYOHN.mudtSYOHN(0).mdecUKINS
-                            .decTEIKA_SYOHN = gobjSYOHN.mudtSYOHN(0).mdecTEIKA
-                        End With
+                        Call subSet_EtcArray(intCnt, gobjSYOHN.mudtSYOHN(0))
+                        gudtMeisai(intCnt).intCLASS = gobjSYOHN.mudtSYOHN(0).mintCLASS
 
                     Catch ex As Exception
                         intCnt = -1

@@ -359,22 +359,8 @@ Partial Public Class frmMT0573
 
         '消費税伝票区分
         '（売上区分：１伝票全部同じ）
-        gudtEtc(intMRow + 1).intTax = udtSYOHN.mintURITAX
-        ' 部門(税率の取得用)と再表示・取消用の商品情報
-        With gudtEtc(intMRow + 1)
-            .intBumon = udtSYOHN.mintBUMON
-            .strJAN_NM = udtSYOHN.mstrNM
-            .intMaker = udtSYOHN.mintMAKER
-            .strHinban = udtSYOHN.mstrHINBAN
-            .intColor = udtSYOHN.mintCOLONO
-            .intSize = udtSYOHN.mintSIZENO
-            .intClass = udtSYOHN.mintCLASS
-            .decDKIN_SYOHN = udtSYOHN.mdecDKIN
-            .decUKIN_SYOHN = udtSYOHN.mdecUKIN
-            .decDKINS_SYOHN = udtSYOHN.mdecDKINS
-            .decUKINS_SYOHN = udtSYOHN.mdecUKINS
-            .decTEIKA_SYOHN = udtSYOHN.mdecTEIKA
-        End With
+        ' 部門(税率の取得用)と再表示・取消用の商品情報も合わせて格納
+        Call subSet_EtcArray(intMRow + 1, udtSYOHN)
 
         ' The new cost starts equal to the master cost; the new selling price is left unset, as on
         ' F7. The BEFOR_ fields keep the master values as they were when the code was entered.
@@ -403,6 +389,35 @@ Partial Public Class frmMT0573
             'BEFOR_TEIKA
             .decBEFOR_TEIKA = udtSYOHN.mdecTEIKA
 
+        End With
+
+    End Sub
+
+    '''--------------------------------------
+    ''' <summary>
+    '''     商品マスタの情報を商品関連配列へ格納</summary>
+    ''' <param name="intI">
+    '''     配列インデックス (マルチロウインデックス + 1)</param>
+    ''' <param name="udtSYOHN">
+    '''     商品マスタから格納された構造体</param>
+    '''--------------------------------------
+    Private Sub subSet_EtcArray(ByVal intI As Integer, _
+                                ByVal udtSYOHN As clsSYOHN.mclsSYOHN.Data)
+
+        With gudtEtc(intI)
+            .strJAN_NM = udtSYOHN.mstrNM
+            .intBumon = udtSYOHN.mintBUMON
+            .intTax = udtSYOHN.mintURITAX
+            .intMaker = udtSYOHN.mintMAKER
+            .strHinban = udtSYOHN.mstrHINBAN
+            .intColor = udtSYOHN.mintCOLONO
+            .intSize = udtSYOHN.mintSIZENO
+            .intClass = udtSYOHN.mintCLASS
+            .decDKIN_SYOHN = udtSYOHN.mdecDKIN
+            .decUKIN_SYOHN = udtSYOHN.mdecUKIN
+            .decDKINS_SYOHN = udtSYOHN.mdecDKINS
+            .decUKINS_SYOHN = udtSYOHN.mdecUKINS
+            .decTEIKA_SYOHN = udtSYOHN.mdecTEIKA
         End With
 
     End Sub
