@@ -1,7 +1,7 @@
 Imports MT0573
 Imports GrapeCity.Win.ElTabelle
 
-''' <summary>J5 product entry, J6 F7 product selection, J8 F9 discount, J9 全対象 / 全対象外.</summary>
+''' <summary>Product entry, F7 product selection, F9 discount, 全対象 / 全対象外.</summary>
 Public Class GridTests
     Friend Const JAN_TEA As String = "4900000000016"      '食品 8%, 定価 150, 売単価 128
     Friend Const JAN_SHIRT As String = "4900000000023"    '衣料 10%, 定価 2000, 売単価 1800
@@ -29,7 +29,7 @@ Public Class GridTests
     End Function
 
     <Fact>
-    Public Sub J5_ProductEntryFillsRowComputesTaxAndToggles()
+    Public Sub ProductEntryFillsRowComputesTaxAndToggles()
         Run(Sub()
                 Dim frm As frmMT0573 = NewSlip()
                 Dim grid As MultiRowSheet = frm.mrsMEISAI
@@ -100,7 +100,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J6_F7_AddsChosenProductsSkipsEnteredOnes()
+    Public Sub F7_AddsChosenProductsSkipsEnteredOnes()
         Run(Sub()
                 Dim frm As frmMT0573 = NewSlip()
                 TypeCell(frm, 0, "JAN", JAN_TEA)
@@ -117,7 +117,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J8_F9_SetsDiscountedPriceOnListOrSellingPrice()
+    Public Sub F9_SetsDiscountedPriceOnListOrSellingPrice()
         Run(Sub()
                 Dim frm As frmMT0573 = NewSlip()
                 Key(frm, Keys.F9)
@@ -139,7 +139,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J9_AllTargetAndAllExcluded()
+    Public Sub AllTargetAndAllExcluded()
         Run(Sub()
                 Dim frm As frmMT0573 = NewSlip()
                 TypeCell(frm, 0, "JAN", JAN_TEA)

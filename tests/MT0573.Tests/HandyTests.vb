@@ -1,6 +1,6 @@
 Imports MT0573
 
-''' <summary>J7 F5 handy import.</summary>
+''' <summary>F5 handy import.</summary>
 Public Class HandyTests
     ''' <summary>Records in the widths of INI\Handy.xml: 区分 1, 店番 3, 号機 2, 汎用 4, JAN 13, 数量 5, 日付 8, 時刻 6, 担当 6, 仕入先 6.</summary>
     Private Shared Sub WriteHandy(ByVal ParamArray strJANs() As String)
@@ -10,7 +10,7 @@ Public Class HandyTests
     End Sub
 
     <Fact>
-    Public Sub J7_F5_ImportsHandyRecords()
+    Public Sub F5_ImportsHandyRecords()
         Run(Sub()
                 WriteHandy(GridTests.JAN_TEA, "4900000000092", "4900000000078", GridTests.JAN_SHIRT, GridTests.JAN_SHIRT)
                 Dim frm As frmMT0573 = GridTests.NewSlip()

@@ -1,13 +1,13 @@
 Imports MT0573
 
-''' <summary>J2 store, J3 reservation number, J4 date.</summary>
+''' <summary>Store, reservation number, date.</summary>
 Public Class KeyEntryTests
     Private Shared Function Date8(ByVal intDays As Integer) As String
         Return Date.Today.AddDays(intDays).ToString("yyyy/MM/dd")
     End Function
 
     <Fact>
-    Public Sub J2_StoreCodeSearchAndCombo()
+    Public Sub StoreCodeSearchAndCombo()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 Enter(frm.txtTenpo, "102")
@@ -34,7 +34,7 @@ Public Class KeyEntryTests
     End Sub
 
     <Fact>
-    Public Sub J3_ReservationNumberShowsNameAndLoadsDetails()
+    Public Sub ReservationNumberShowsNameAndLoadsDetails()
         Run(Sub()
                 Sql("INSERT INTO bainm (kaisya, tenpo, cd, nm, strdate) VALUES (1, 102, 7, '他店', 20261201)")
                 Dim frm As frmMT0573 = OpenMain()
@@ -69,7 +69,7 @@ Public Class KeyEntryTests
     End Sub
 
     <Fact>
-    Public Sub J4_DateCompletedCheckedAndStartsNewSlip()
+    Public Sub DateCompletedCheckedAndStartsNewSlip()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 Enter(frm.txtTOKUBAI, "5")

@@ -1,6 +1,6 @@
 Imports MT0573
 
-''' <summary>J10 F12 register for chosen stores, with immediate apply.</summary>
+''' <summary>F12 register for chosen stores, with immediate apply.</summary>
 Public Class RegisterTests
     ''' <summary>Checks those stores in the store dialog and presses 実行.</summary>
     Private Shared Function ChooseStores(ByVal f As Form, ByVal ParamArray intStores() As Integer) As Boolean
@@ -17,7 +17,7 @@ Public Class RegisterTests
     End Function
 
     <Fact>
-    Public Sub J10_F12_RegistersForChosenStores()
+    Public Sub F12_RegistersForChosenStores()
         Run(Sub()
                 Dim frm As frmMT0573 = GridTests.NewSlip()
                 GridTests.TypeCell(frm, 0, "JAN", GridTests.JAN_TEA)

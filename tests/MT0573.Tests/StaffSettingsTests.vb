@@ -1,6 +1,6 @@
 Imports MT0573
 
-''' <summary>J12 staff change (Shift+F1), J13 screen settings (Shift+F5).</summary>
+''' <summary>Staff change (Shift+F1), screen settings (Shift+F5).</summary>
 Public Class StaffSettingsTests
     Private Shared Function EnterPassword(ByVal f As Form, ByVal strPass As String) As Boolean
         f.Controls.OfType(Of TextBox).First.Text = strPass
@@ -14,7 +14,7 @@ Public Class StaffSettingsTests
     End Sub
 
     <Fact>
-    Public Sub J12_StaffWithPasswordTakesOver()
+    Public Sub StaffWithPasswordTakesOver()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 Answer(Function(f) ChooseInList(f, "2"))
@@ -47,7 +47,7 @@ Public Class StaffSettingsTests
     End Function
 
     <Fact>
-    Public Sub J13_SettingsAreSavedAndApplied()
+    Public Sub SettingsAreSavedAndApplied()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 Answer(Function(f)

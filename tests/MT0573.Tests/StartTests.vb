@@ -1,13 +1,13 @@
 Imports MT0573
 
-''' <summary>J1 start, J11 F3 cancel, J14 F1 end, J15 Shift.</summary>
+''' <summary>Start, F3 cancel, F1 end, Shift.</summary>
 Public Class StartTests
     Private Shared Function KeyTexts(ByVal frm As frmMT0573) As List(Of String)
         Return frm.CntFP.Controls.OfType(Of Label).Select(Function(l) l.Text.Replace(vbCrLf, " ")).ToList
     End Function
 
     <Fact>
-    Public Sub J1_StartShowsHeaderStoreAndReservations()
+    Public Sub StartShowsHeaderStoreAndReservations()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 With frm.CntHP
@@ -35,7 +35,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J11_F3_ClearsBackToKeyEntry()
+    Public Sub F3_ClearsBackToKeyEntry()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 frm.txtTOKUBAI.Text = "1"
@@ -54,7 +54,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J14_F1_WritesStaffBackAndEnds()
+    Public Sub F1_WritesStaffBackAndEnds()
         Run(Sub()
                 Dim strIni As String = IO.Path.Combine(AppDir, "INI", "CommDB.xml")
                 IO.File.WriteAllText(strIni, IO.File.ReadAllText(strIni).Replace("<Xml担当者>1<", "<Xml担当者>2<").Replace("<Xml担当Level>1<", "<Xml担当Level>0<"))
@@ -71,7 +71,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J15_ShiftShowsSecondFkeyLayer()
+    Public Sub ShiftShowsSecondFkeyLayer()
         Run(Sub()
                 Dim frm As frmMT0573 = OpenMain()
                 Key(frm, Keys.ShiftKey)
