@@ -44,7 +44,7 @@ Partial Public Class frmMT0573
     Private Const F新規 As Integer = 6
     Private Const F商品選択 As Integer = 7
     Private Const F削除 As Integer = 8
-    Private Const F印刷 As Integer = 9
+    Private Const F値引 As Integer = 9
 
     '*************************************************************************************************
     '　モジュール変数宣言

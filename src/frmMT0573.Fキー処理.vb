@@ -142,12 +142,12 @@ Partial Public Class frmMT0573
                 If Not .cboTOKUBAI.Enabled Then .cboTOKUBAI.Enabled = True
             End With
 
-            mblnFkeyUse(1) = True
-            mblnFkeyUse(3) = True
-            mblnFkeyUse(5) = False
-            mblnFkeyUse(7) = False
-            mblnFkeyUse(8) = False
-            mblnFkeyUse(9) = False
+            mblnFkeyUse(F終了) = True
+            mblnFkeyUse(F中止) = True
+            mblnFkeyUse(F取込HT) = False
+            mblnFkeyUse(F商品選択) = False
+            mblnFkeyUse(F削除) = False
+            mblnFkeyUse(F値引) = False
             mblnFkeyUse(F検索) = False
             mblnFkeyUse(F実行) = False
             mblnFkeyUse(F担当) = True
@@ -237,7 +237,7 @@ Partial Public Class frmMT0573
         If Not e Then
             mblnChk_Cancel = False
             NnsTextBox.NnsTextBox.NnsExitCheckSh = True
-        ElseIf 1 = intI Or 3 = intI Or F担当 = intI Then
+        ElseIf F終了 = intI Or F中止 = intI Or F担当 = intI Then
             NnsTextBox.NnsTextBox.NnsExitCheckSh = False
             mblnChk_Cancel = True
         End If
@@ -250,9 +250,9 @@ Partial Public Class frmMT0573
         '-----------------------------------------------------------------------
 
         Select Case e
-            Case 1 'Fkey 終了(F1)
+            Case F終了 'Fkey 終了(F1)
                 Me.Close()
-            Case 3 'F3
+            Case F中止 'F3
                 Call EnaledHist(True)    '伝票歴照会
 
                 Call sub画面初期化(False) '画面の初期化
@@ -261,9 +261,9 @@ Partial Public Class frmMT0573
                 CntFP.cntsubFP_Disp(5)
                 subSetFocus_KeyControl() '処理区分 & キーのフォーカスセット
 
-            Case 5 'F5 削除
+            Case F取込HT 'F5 HT取込
                 Call subReadHTdata() '履歴データの読込み
-            Case 7 'F7 商品選択
+            Case F商品選択 'F7 商品選択
 
                 '-------- フォーム(MT2_SYOHN_SELECT)を呼び出す
                 Dim frm As New frmMT2_SYOHN_SELECT.mFrmMT2_SYOHN_SELECT
@@ -310,7 +310,7 @@ Partial Public Class frmMT0573
                 End If
                 frm.Dispose()
                 frm = Nothing
-            Case 9 'Fkey 値引額の設定(F9)
+            Case F値引 'Fkey 値引額の設定(F9)
                 Call Set値引額()
             Case F検索 'F11(検索)
 
@@ -389,10 +389,10 @@ Partial Public Class frmMT0573
         Dim xsSerializer As New XmlSerializer(GetType(frmMT0573.XmlData))
 
         ' gudt項目Data slots 2 to 5 hold the 店舗, 予約番号, 特売名称 and 適用日付 items, in that order.
-        Me.mXml画面定義.Xml店舗 = fncMake1Line(gudt項目Data(2))
-        Me.mXml画面定義.Xml予約番号 = fncMake1Line(gudt項目Data(3))
-        Me.mXml画面定義.Xml特売名称 = fncMake1Line(gudt項目Data(4))
-        Me.mXml画面定義.Xml適用日付 = fncMake1Line(gudt項目Data(5))
+        Me.mXml画面定義.Xml店舗 = fncMake1Line(gudt項目Data(KeyCtrl.店舗))
+        Me.mXml画面定義.Xml予約番号 = fncMake1Line(gudt項目Data(KeyCtrl.予約番号))
+        Me.mXml画面定義.Xml特売名称 = fncMake1Line(gudt項目Data(KeyCtrl.特売名称))
+        Me.mXml画面定義.Xml適用日付 = fncMake1Line(gudt項目Data(KeyCtrl.適用日付))
         Call xsSerializer.Serialize(xwXml, Me.mXml画面定義)
 
         xwXml.Close()
@@ -457,12 +457,12 @@ Partial Public Class frmMT0573
     'genmMode 処理区分 によって Fキーをセットする
     Private Sub sub処理区分Fkey設定(ByVal enmMode As 処理Mode)
         '---------------------------------------------------------------------------
-        mblnFkeyUse(1) = False
-        mblnFkeyUse(3) = True
+        mblnFkeyUse(F終了) = False
+        mblnFkeyUse(F中止) = True
 
-        mblnFkeyUse(6) = False
-        mblnFkeyUse(8) = False
-        mblnFkeyUse(9) = False
+        mblnFkeyUse(F新規) = False
+        mblnFkeyUse(F削除) = False
+        mblnFkeyUse(F値引) = False
         mblnFkeyUse(F検索) = False
         mblnFkeyUse(F実行) = True
 
@@ -471,21 +471,21 @@ Partial Public Class frmMT0573
 
         Select Case enmMode
             Case 処理Mode.新規, 処理Mode.Free
-                mblnFkeyUse(5) = True
-                mblnFkeyUse(7) = True
-                mblnFkeyUse(9) = True
+                mblnFkeyUse(F取込HT) = True
+                mblnFkeyUse(F商品選択) = True
+                mblnFkeyUse(F値引) = True
 
             Case 処理Mode.変更
-                mblnFkeyUse(5) = False
-                mblnFkeyUse(7) = True
-                mblnFkeyUse(9) = True
+                mblnFkeyUse(F取込HT) = False
+                mblnFkeyUse(F商品選択) = True
+                mblnFkeyUse(F値引) = True
 
             ' Delete mode is read-only, so product selection (F7) and discount setting (F9) are
             ' off.
             Case 処理Mode.削除
-                mblnFkeyUse(5) = False
-                mblnFkeyUse(7) = False
-                mblnFkeyUse(9) = False
+                mblnFkeyUse(F取込HT) = False
+                mblnFkeyUse(F商品選択) = False
+                mblnFkeyUse(F値引) = False
         End Select
 
         Call subFkey_Function()
@@ -923,9 +923,9 @@ Partial Public Class frmMT0573
             If blnChk = True Then
                 ' Grid row i maps to gudtMeisai(i + 1). Slot 0 is not touched here. A checked box
                 ' is stored as 1 and a cleared one as 0.
-                gudtMeisai(i + 1).intchkDelete = 1
+                gudtMeisai(i + 1).intchkDelete = enmRowDelete.delete
             Else
-                gudtMeisai(i + 1).intchkDelete = 0
+                gudtMeisai(i + 1).intchkDelete = enmRowDelete.none
             End If
 
         Next

@@ -27,12 +27,11 @@ Partial Public Class frmMT0573
 #End Region
 
     Private Sub txtTOKUBAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTOKUBAI.KeyDown
-        Dim intDEN_KBN As Integer = 28       'データベースNo
         Dim lng処理Ret As Long
         Dim lng最大伝票数 As Integer
         '-----------------------------------------
         If e.KeyCode = Keys.[Home] Then
-            lng処理Ret = fnc検索ByMasterGet(intDEN_KBN, txtTOKUBAI_NM)
+            lng処理Ret = fnc検索ByMasterGet(gESMaster.TENBETU, txtTOKUBAI_NM)
             If -1 < lng処理Ret Then
                 ' Return Cd Setting!
                 txtTOKUBAI.Text = lng処理Ret.ToString
@@ -79,8 +78,8 @@ Partial Public Class frmMT0573
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
-        ' Passing 5 skips the empty-date message, because the date was already validated above.
-        If fncCheck_HeddaKeyValue(5) = False Then Exit Sub
+        ' Passing KeyCtrl.適用日付 skips the empty-date message, because the date was already validated above.
+        If fncCheck_HeddaKeyValue(KeyCtrl.適用日付) = False Then Exit Sub
         ' The grid already holds rows, so only the start date changed. Re-enable first so that
         ' moving a past date to today or later unlocks editing. chkTekiyouSumi locks it again if
         ' the date is still not editable.
@@ -188,9 +187,9 @@ Partial Public Class frmMT0573
     ''' </summary>
     Private Sub EnaledHist(ByVal blnE As Boolean)
         mrsMEISAI.Enabled = blnE
-        mblnFkeyUse(5) = blnE
-        mblnFkeyUse(7) = blnE
-        mblnFkeyUse(9) = blnE
+        mblnFkeyUse(F取込HT) = blnE
+        mblnFkeyUse(F商品選択) = blnE
+        mblnFkeyUse(F値引) = blnE
         mblnFkeyUse(F実行) = blnE
         ' Called once, after all flags are set.
         Call subFkey_Function()
@@ -239,19 +238,19 @@ Partial Public Class frmMT0573
     Private Function fncCheck_HeddaKeyValue(Optional ByVal intNoCheck As Integer = 0) As Boolean
         Dim intBetu As Integer
         Dim strMsg As String = ""
-        For intBetu = 2 To 5
+        For intBetu = KeyCtrl.店舗 To KeyCtrl.適用日付
             If mctrlKey(intBetu).Text = "" Then
                 Select Case intBetu
-                    Case 2
+                    Case KeyCtrl.店舗
                         strMsg = mXml画面定義.XmlTENPO & "番号の入力がありません"
-                    Case 3
+                    Case KeyCtrl.予約番号
                         strMsg = "予約番号の入力がありません"
-                    Case 4
+                    Case KeyCtrl.特売名称
                         strMsg = "特売名称の入力がありません"
-                    Case 5
+                    Case KeyCtrl.適用日付
                         ' With intNoCheck = 5 an empty date gives no message, but Exit For still
                         ' ends the loop and the store lookup below runs.
-                        If intNoCheck <> 5 Then
+                        If intNoCheck <> KeyCtrl.適用日付 Then
                             strMsg = "適用日付の入力がありません"
                         End If
                 End Select
@@ -267,7 +266,7 @@ Partial Public Class frmMT0573
         ' The loop above has already ensured the store text is not empty before CInt.
         If "未登録" = fncGetNM_MyTable(gdtbTENPO, CInt(txtTenpo.Text)) Then
             strMsg = mXml画面定義.XmlTENPO & "番号の登録がありません"
-            intBetu = 2
+            intBetu = KeyCtrl.店舗
         End If
         If strMsg <> "" Then
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -278,12 +277,12 @@ Partial Public Class frmMT0573
     End Function
     Private Sub subInit_KeyControl(ByVal bln初期化 As Boolean)
         Dim intNo As Integer
-        For intNo = 2 To 5
+        For intNo = KeyCtrl.店舗 To KeyCtrl.適用日付
             If 0 < gudt項目Data(intNo).intInit Or bln初期化 Then
                 ' Held True while texts are set here and cleared only after the loop.
                 mblnChk_Cancel = True
                 Select Case intNo
-                    Case 2
+                    Case KeyCtrl.店舗
                         ' Any value other than 99999 presets the store code and name. 99999 leaves
                         ' both blank.
                         If gintIni処理店舗 <> 99999 Then
@@ -293,7 +292,7 @@ Partial Public Class frmMT0573
                             mctrlKey(intNo).Text = ""
                             lblTenpoNM.Text = ""
                         End If
-                    Case 5
+                    Case KeyCtrl.適用日付
                         ' A nonzero preset fills in today's date. A blank or zero preset leaves
                         ' the date empty.
                         If Trim(gudt項目Data(intNo).strNewSet) <> "" AndAlso 0 <> CInt(gudt項目Data(intNo).strNewSet) Then
@@ -312,7 +311,7 @@ Partial Public Class frmMT0573
     Private Sub subSetFocus_KeyControl()
         Dim intNo As Integer
         mblnChk_Cancel = True
-        For intNo = 2 To 5
+        For intNo = KeyCtrl.店舗 To KeyCtrl.適用日付
             If 0 < gudt項目Data(intNo).intFocus Then
                 mctrlKey(intNo).Focus()
                 mblnChk_Cancel = False
@@ -321,7 +320,7 @@ Partial Public Class frmMT0573
         Next
         ' Focus goes to the first of items 2-5 whose intFocus is above 0, otherwise to the sale
         ' code.
-        mctrlKey(3).Focus()
+        mctrlKey(KeyCtrl.予約番号).Focus()
         mblnChk_Cancel = False
     End Sub
     ''' <summary>
@@ -387,11 +386,9 @@ Partial Public Class frmMT0573
     End Sub
 
     Private Sub txtTenpo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTenpo.KeyDown
-        Dim intDEN_KBN As Integer       'データベースNo
         Dim lng処理Ret As Long                  ' 処理Ret
         If e.KeyCode = Keys.[Home] Then
-            intDEN_KBN = 3
-            lng処理Ret = fnc検索ByMasterGet(intDEN_KBN, lblTenpoNM)
+            lng処理Ret = fnc検索ByMasterGet(gESMaster.Tenpo, lblTenpoNM)
             ' When the search returns no code (-1), the name label is refilled from the code
             ' already typed.
             If -1 < lng処理Ret Then
@@ -405,11 +402,9 @@ Partial Public Class frmMT0573
         lblTenpoNM.Refresh()
     End Sub
     Private Sub txtTenpo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTenpo.DoubleClick, lblTenpoCD.Click
-        Dim intDEN_KBN As Integer       'データベースNo
         Dim lng処理Ret As Long                  ' 処理Ret
         If txtTenpo.Enabled = True Then
-            intDEN_KBN = 3
-            lng処理Ret = fnc検索ByMasterGet(intDEN_KBN, lblTenpoNM)
+            lng処理Ret = fnc検索ByMasterGet(gESMaster.Tenpo, lblTenpoNM)
             If -1 < lng処理Ret Then
                 txtTenpo.Text = lng処理Ret.ToString
                 txtTOKUBAI.Focus()
@@ -423,10 +418,9 @@ Partial Public Class frmMT0573
         End If
     End Sub
     Private Sub txtTOKUBAI_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTOKUBAI.DoubleClick, lbl特売CD.Click
-        Dim intDEN_KBN As Integer = 28       'データベースNo
         Dim lng処理Ret As Long                 ' 処理Ret
         If txtTOKUBAI.Enabled = True Then
-            lng処理Ret = fnc検索ByMasterGet(intDEN_KBN, txtTOKUBAI_NM)
+            lng処理Ret = fnc検索ByMasterGet(gESMaster.TENBETU, txtTOKUBAI_NM)
             If -1 < lng処理Ret Then
                 ' Return Cd Setting!
                 txtTOKUBAI.Text = lng処理Ret.ToString
@@ -491,10 +485,10 @@ Partial Public Class frmMT0573
                     mrsMEISAI(intRow, "chkDelete").Value = 1
                     ' gudtMeisai is indexed one higher than the grid row, so grid row r is stored
                     ' in gudtMeisai(r + 1).
-                    gudtMeisai(intRow + 1).intchkDelete = 1
+                    gudtMeisai(intRow + 1).intchkDelete = enmRowDelete.delete
                 Else
                     mrsMEISAI(intRow, "chkDelete").Value = 0
-                    gudtMeisai(intRow + 1).intchkDelete = 0
+                    gudtMeisai(intRow + 1).intchkDelete = enmRowDelete.none
                 End If
 
         End Select
@@ -526,8 +520,8 @@ Partial Public Class frmMT0573
         Call CntFP.cntsubFP_Disp(5)
         ' F5 is turned off as soon as the grid has more than one row, and subFkey_Function runs
         ' only when the flag actually changes.
-        If mblnFkeyUse(5) = True AndAlso 1 < mrsMEISAI.MaxMRows Then
-            mblnFkeyUse(5) = False
+        If mblnFkeyUse(F取込HT) = True AndAlso 1 < mrsMEISAI.MaxMRows Then
+            mblnFkeyUse(F取込HT) = False
             Call subFkey_Function()
         End If
 

@@ -219,10 +219,10 @@ Partial Public Class frmMT0573
                             'JANコードから商品情報を取得する。
                             lblnRet = gobjSYOHN.fnc商品_get()
                             ' A product that is not registered still gets a row, marked with
-                            ' intchkDelete = 1, and lstrMsg keeps only the most recent error text.
+                            ' intchkDelete = enmRowDelete.delete, and lstrMsg keeps only the most recent error text.
                             If lblnRet = False Then
                                 lstrMsg = gstrMsg商品未登録
-                                gudtMeisai(intCnt).intchkDelete = 1
+                                gudtMeisai(intCnt).intchkDelete = enmRowDelete.delete
                             End If
                             ' Tax class 9 means the product takes its tax from its department, so
                             ' the department is looked up and its tax replaces the product value.
@@ -234,7 +234,7 @@ Partial Public Class frmMT0573
                                     gobjSYOHN.mudtSYOHN(0).mintURITAX = gobjBumon.mudtBUMON(0).mintURITAX
                                 Else
                                     lstrMsg = gstrMsg部門未登録
-                                    gudtMeisai(intCnt).intchkDelete = 1
+                                    gudtMeisai(intCnt).intchkDelete = enmRowDelete.delete
                                 End If
                             End If
 
@@ -327,10 +327,10 @@ Partial Public Class frmMT0573
 
             ' mctrlKey must already be sized to at least index 5 before this runs. Its slots 2 to
             ' 5 use the same numbers as gudt項目Data.
-            mctrlKey(2) = .txtTenpo
-            mctrlKey(3) = .txtTOKUBAI
-            mctrlKey(4) = .txtTOKUBAI_NM
-            mctrlKey(5) = .txtSDate
+            mctrlKey(KeyCtrl.店舗) = .txtTenpo
+            mctrlKey(KeyCtrl.予約番号) = .txtTOKUBAI
+            mctrlKey(KeyCtrl.特売名称) = .txtTOKUBAI_NM
+            mctrlKey(KeyCtrl.適用日付) = .txtSDate
         End With
 
     End Sub
@@ -351,47 +351,47 @@ Partial Public Class frmMT0573
 
             .mcntFPintF_FUNC(0) = True
             '終了　使用可
-            .mcntFPintF_FUNC(1) = True
-            .mcntFPstrL_NAME(1) = "F1"
-            .mcntFPstrB_NAME(1) = "終了"
-            .mcntFPcolBColor(1) = Color.LightCoral
-            .mcntFPcolFColor(1) = Color.Black
+            .mcntFPintF_FUNC(F終了) = True
+            .mcntFPstrL_NAME(F終了) = "F1"
+            .mcntFPstrB_NAME(F終了) = "終了"
+            .mcntFPcolBColor(F終了) = Color.LightCoral
+            .mcntFPcolFColor(F終了) = Color.Black
             '中止　使用不可
-            .mcntFPintF_FUNC(3) = False
-            .mcntFPstrL_NAME(3) = "F3"
-            .mcntFPstrB_NAME(3) = "中止"
-            .mcntFPcolBColor(3) = Color.LightPink
-            .mcntFPcolFColor(3) = Color.Red
+            .mcntFPintF_FUNC(F中止) = False
+            .mcntFPstrL_NAME(F中止) = "F3"
+            .mcntFPstrB_NAME(F中止) = "中止"
+            .mcntFPcolBColor(F中止) = Color.LightPink
+            .mcntFPcolFColor(F中止) = Color.Red
             'HT取込　使用不可
-            .mcntFPintF_FUNC(5) = False
-            .mcntFPstrL_NAME(5) = "F5"
-            .mcntFPstrB_NAME(5) = "HT取込"
-            .mcntFPcolBColor(5) = gcolBフリー
-            .mcntFPcolFColor(5) = gcolF取込HT
+            .mcntFPintF_FUNC(F取込HT) = False
+            .mcntFPstrL_NAME(F取込HT) = "F5"
+            .mcntFPstrB_NAME(F取込HT) = "HT取込"
+            .mcntFPcolBColor(F取込HT) = gcolBフリー
+            .mcntFPcolFColor(F取込HT) = gcolF取込HT
             '新規　使用不可
-            .mcntFPintF_FUNC(6) = False
-            .mcntFPstrL_NAME(6) = "F6"
-            .mcntFPstrB_NAME(6) = "新規"
-            .mcntFPcolBColor(6) = gcolB新規
-            .mcntFPcolFColor(6) = gcolF新規
+            .mcntFPintF_FUNC(F新規) = False
+            .mcntFPstrL_NAME(F新規) = "F6"
+            .mcntFPstrB_NAME(F新規) = "新規"
+            .mcntFPcolBColor(F新規) = gcolB新規
+            .mcntFPcolFColor(F新規) = gcolF新規
             '商品選択　使用不可
-            .mcntFPintF_FUNC(7) = False
-            .mcntFPstrL_NAME(7) = "F7"
-            .mcntFPstrB_NAME(7) = mXml画面定義.XmlSYOHN
-            .mcntFPcolBColor(7) = gcolB変更
-            .mcntFPcolFColor(7) = gcolF商品選択
+            .mcntFPintF_FUNC(F商品選択) = False
+            .mcntFPstrL_NAME(F商品選択) = "F7"
+            .mcntFPstrB_NAME(F商品選択) = mXml画面定義.XmlSYOHN
+            .mcntFPcolBColor(F商品選択) = gcolB変更
+            .mcntFPcolFColor(F商品選択) = gcolF商品選択
             '削除　使用不可
-            .mcntFPintF_FUNC(8) = False
-            .mcntFPstrL_NAME(8) = "F8"
-            .mcntFPstrB_NAME(8) = "削除"
-            .mcntFPcolBColor(8) = gcolB削除
-            .mcntFPcolFColor(8) = gcolF削除
+            .mcntFPintF_FUNC(F削除) = False
+            .mcntFPstrL_NAME(F削除) = "F8"
+            .mcntFPstrB_NAME(F削除) = "削除"
+            .mcntFPcolBColor(F削除) = gcolB削除
+            .mcntFPcolFColor(F削除) = gcolF削除
             '値引　使用不可
-            .mcntFPintF_FUNC(9) = False
-            .mcntFPstrL_NAME(9) = "F9"
-            .mcntFPstrB_NAME(9) = "値引"
-            .mcntFPcolBColor(9) = gcolB印字
-            .mcntFPcolFColor(9) = gcolF印字
+            .mcntFPintF_FUNC(F値引) = False
+            .mcntFPstrL_NAME(F値引) = "F9"
+            .mcntFPstrB_NAME(F値引) = "値引"
+            .mcntFPcolBColor(F値引) = gcolB印字
+            .mcntFPcolFColor(F値引) = gcolF印字
 
             '検索　使用不可
             .mcntFPintF_FUNC(F検索) = False
@@ -525,13 +525,13 @@ Partial Public Class frmMT0573
         gudt項目Data(1).strName = mXml画面定義.XmlMyPrinter  'WS用追加
 
         strSplit = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strSplit, 2)
+        Call sub各項目定義変換処理(strSplit, KeyCtrl.店舗)
         strSplit = Split(mXml画面定義.Xml予約番号, ",")
-        Call sub各項目定義変換処理(strSplit, 3)
+        Call sub各項目定義変換処理(strSplit, KeyCtrl.予約番号)
         strSplit = Split(mXml画面定義.Xml特売名称, ",")
-        Call sub各項目定義変換処理(strSplit, 4)
+        Call sub各項目定義変換処理(strSplit, KeyCtrl.特売名称)
         strSplit = Split(mXml画面定義.Xml適用日付, ",")
-        Call sub各項目定義変換処理(strSplit, 5)
+        Call sub各項目定義変換処理(strSplit, KeyCtrl.適用日付)
 
     End Sub
     '******************************************************************************
@@ -566,10 +566,10 @@ Partial Public Class frmMT0573
     '******************************************************************************
     Private Sub sub画面項目セット処理()
         With Me
-            Call subSet画面項目属性(2, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
-            Call subSet画面項目属性(3, .lbl特売CD, .txtTOKUBAI)
-            Call subSet画面項目属性(4, Nothing, .txtTOKUBAI_NM)
-            Call subSet画面項目属性(5, .lblSDate, .txtSDate)
+            Call subSet画面項目属性(KeyCtrl.店舗, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
+            Call subSet画面項目属性(KeyCtrl.予約番号, .lbl特売CD, .txtTOKUBAI)
+            Call subSet画面項目属性(KeyCtrl.特売名称, Nothing, .txtTOKUBAI_NM)
+            Call subSet画面項目属性(KeyCtrl.適用日付, .lblSDate, .txtSDate)
         End With
     End Sub
 

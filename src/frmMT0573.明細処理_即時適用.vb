@@ -567,7 +567,7 @@ Partial Public Class frmMT0573
                 'NEW_CLASS
                 mrsMEISAI.Item(intRowWork, "NEW_CLASS").Value = gudtMeisai(intRow).intCLASS
                 'chkDelete
-                mrsMEISAI.Item(intRowWork, "chkDelete").Value = gudtMeisai(intRow).intchkDelete <> 0
+                mrsMEISAI.Item(intRowWork, "chkDelete").Value = gudtMeisai(intRow).intchkDelete <> enmRowDelete.none
 
             End With
 
@@ -995,8 +995,8 @@ Partial Public Class frmMT0573
 
 
         mrsMEISAI.Focus()
-        Call mrsMEISAI.KeyAction(CType(18, MKeyAction))
-        Call mrsMEISAI.KeyAction(CType(16, MKeyAction))
+        Call mrsMEISAI.KeyAction(MKeyAction.FirstCell)
+        Call mrsMEISAI.KeyAction(MKeyAction.FirstMRow)
 
     End Sub
 

@@ -18,7 +18,7 @@ Public Class frmMT0573_設定
         For intCol = 0 To 7
             Me.Controls.Add(New Label With {.Text = mstrCaption(intCol), .Location = New Point(mintLeft(intCol), 8), .Size = New Size(mintWidth(intCol), 18)})
         Next
-        For intNo As Integer = 2 To 5
+        For intNo As Integer = KeyCtrl.店舗 To KeyCtrl.適用日付
             Dim udt As 項目 = gudt項目Data(intNo)
             mctrlItem(intNo, 0) = New TextBox With {.Text = udt.strName}
             mctrlItem(intNo, 1) = New CheckBox With {.Checked = udt.intLevel > 0}
@@ -37,7 +37,7 @@ Public Class frmMT0573_設定
     End Sub
 
     Private Sub btn保存_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn保存.Click
-        For intNo As Integer = 2 To 5
+        For intNo As Integer = KeyCtrl.店舗 To KeyCtrl.適用日付
             With gudt項目Data(intNo)
                 .strName = mctrlItem(intNo, 0).Text
                 ' 表示するときは元のレベル(1以上)を残す
