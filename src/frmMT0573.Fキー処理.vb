@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports GrapeCity.Win.MultiRow
 Imports GrapeCity.Win.ElTabelle
 Imports System.Xml.Serialization
 Imports System.IO
@@ -574,10 +573,8 @@ Partial Public Class frmMT0573
         Dim rtn As Boolean = False
         Dim frmB As frmMT0573_配信
         Dim mintTenpo() As Integer
-        Dim intActiveMRIdx As Integer
         Dim sMsg As String = ""
-        Dim sMsg2 As String = ""
-        Dim intI As Integer, intMax As Integer
+        Dim intMax As Integer
 
         intMax = 0
 
@@ -672,7 +669,6 @@ Partial Public Class frmMT0573
         Call subSet_HeddaData()
 
         '各店舗の予約売価変更にデータを Insert
-        ReDim gobjBAIHN.mudtM(gudtMeisai.Length)
         gobjBAIHN.mudtM = gudtMeisai
         ' This is the count of data rows, excluding the trailing row. For example, 4 grid rows
         ' send 3 details.

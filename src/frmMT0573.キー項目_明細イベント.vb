@@ -1,5 +1,3 @@
-Imports MT0556.クラス結合情報
-Imports MT0556.クラス列挙定数
 Imports cntFkeyPanel
 Imports cls共通処理
 

@@ -151,7 +151,6 @@ Partial Public Class frmMT0573
         Dim strTmp() As String
         Dim lstrMsg As String = ""
         Dim lblnRet As Boolean
-        Dim llngListCnt As Integer
         Dim listJAN As New List(Of Long)
         intCnt = 0
 
@@ -210,12 +209,10 @@ Partial Public Class frmMT0573
                             ReDim Preserve gudtEtc(20 + intCnt)
                         End If
                         With gobjSYOHN
-                            '要素番号設定
-                            llngListCnt = 0
                             '会社コード設定
-                            .mudtSYOHN(llngListCnt).mintKAISYA = gintIni会社
-                            .mudtSYOHN(llngListCnt).mintTENPO = CType(strTmp(1), Integer)
-                            .mudtSYOHN(llngListCnt).mlngCD = CType(strTmp(4), Long)
+                            .mudtSYOHN(0).mintKAISYA = gintIni会社
+                            .mudtSYOHN(0).mintTENPO = CType(strTmp(1), Integer)
+                            .mudtSYOHN(0).mlngCD = CType(strTmp(4), Long)
                             'JANコードから商品情報を取得する。
                             lblnRet = gobjSYOHN.fnc商品_get()
                             ' A product that is not registered still gets a row, marked with
@@ -480,7 +477,7 @@ Partial Public Class frmMT0573
     '備考      :
     '******************************************************************************
     Private Sub subXml_画面定義_Read()
-        Dim sRead As System.IO.StreamReader
+        Dim sRead As System.IO.StreamReader = Nothing
         Dim XmlSer As System.Xml.Serialization.XmlSerializer
         Dim strFullPath As String
 

@@ -727,7 +727,6 @@ Partial Public Class frmMT0573
 
         Dim blnRet As Boolean : blnRet = True 'ファンクション戻り値
 
-        Dim intI2 As Integer
         Dim strTenpo As String : strTenpo = ""
         Dim intI As Integer
         Dim pcssData As Process

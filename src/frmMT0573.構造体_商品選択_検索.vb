@@ -47,7 +47,6 @@ Partial Public Class frmMT0573
 
         Dim lngIdx As Integer
         Dim intRow_read As Integer
-        Dim i As Integer
         Dim strSMsg As String = ""
 
         Dim intCurrentMaxRow As Integer      '現在の明細最大行数
@@ -77,21 +76,20 @@ Partial Public Class frmMT0573
             Else
                 '行数を加算
                 intRow_read = intRow_read + 1
-                i = intRow_read
 
                 '取得値セット
-                gudtEtc(i).strJAN_NM = objSyohn.mudtOutSYOHN(lngIdx).strSYOHNNM
-                gudtEtc(i).intBumon = objSyohn.mudtOutSYOHN(lngIdx).intBUMON
-                gudtEtc(i).intTax = objSyohn.mudtOutSYOHN(lngIdx).intTAX
+                gudtEtc(intRow_read).strJAN_NM = objSyohn.mudtOutSYOHN(lngIdx).strSYOHNNM
+                gudtEtc(intRow_read).intBumon = objSyohn.mudtOutSYOHN(lngIdx).intBUMON
+                gudtEtc(intRow_read).intTax = objSyohn.mudtOutSYOHN(lngIdx).intTAX
                 ' A tax class of 9 is replaced by the department's sales tax class, looked up by
                 ' company and department.
-                If gudtEtc(i).intTax = 9 Then
+                If gudtEtc(intRow_read).intTax = 9 Then
                     '部門売上税区分再取得
                     ReDim gobjBumon.mudtBUMON(0)
                     gobjBumon.mudtBUMON(0).mintKAISYA = gintIni会社
                     gobjBumon.mudtBUMON(0).mintCD = objSyohn.mudtOutSYOHN(lngIdx).intBUMON
                     If gobjBumon.fnc部門_get = True Then
-                        gudtEtc(i).intTax = gobjBumon.mudtBUMON(0).mintURITAX
+                        gudtEtc(intRow_read).intTax = gobjBumon.mudtBUMON(0).mintURITAX
                     Else
                         ' The row is still filled in but marked for deletion. If duplicates are
                         ' also found, the duplicate message replaces this one, since only one
@@ -101,16 +99,16 @@ Partial Public Class frmMT0573
                         gudtMeisai(intRow_read).intchkDelete = enmRowDelete.delete
                     End If
                 End If
-                gudtEtc(i).intMaker = objSyohn.mudtOutSYOHN(lngIdx).intMAKER
-                gudtEtc(i).strHinban = objSyohn.mudtOutSYOHN(lngIdx).strHINBAN
-                gudtEtc(i).intColor = objSyohn.mudtOutSYOHN(lngIdx).intCOLOR
-                gudtEtc(i).intSize = objSyohn.mudtOutSYOHN(lngIdx).intSIZE
-                gudtEtc(i).intClass = objSyohn.mudtOutSYOHN(lngIdx).intCLASS
-                gudtEtc(i).decDKIN_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decDKINZ
-                gudtEtc(i).decUKIN_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decUKINZ
-                gudtEtc(i).decDKINS_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decDKINS   '現行外税取込み
-                gudtEtc(i).decUKINS_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decUKINS   '登録時のみ外税取込み
-                gudtEtc(i).decTEIKA_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decTEIKA
+                gudtEtc(intRow_read).intMaker = objSyohn.mudtOutSYOHN(lngIdx).intMAKER
+                gudtEtc(intRow_read).strHinban = objSyohn.mudtOutSYOHN(lngIdx).strHINBAN
+                gudtEtc(intRow_read).intColor = objSyohn.mudtOutSYOHN(lngIdx).intCOLOR
+                gudtEtc(intRow_read).intSize = objSyohn.mudtOutSYOHN(lngIdx).intSIZE
+                gudtEtc(intRow_read).intClass = objSyohn.mudtOutSYOHN(lngIdx).intCLASS
+                gudtEtc(intRow_read).decDKIN_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decDKINZ
+                gudtEtc(intRow_read).decUKIN_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decUKINZ
+                gudtEtc(intRow_read).decDKINS_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decDKINS   '現行外税取込み
+                gudtEtc(intRow_read).decUKINS_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decUKINS   '登録時のみ外税取込み
+                gudtEtc(intRow_read).decTEIKA_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decTEIKA
 
                 With gudtMeisai(intRow_read)
                     .lngJAN = objSyohn.mudtOutSYOHN(lngIdx).lngCD
@@ -120,7 +118,7 @@ Partial Public Class frmMT0573
                     .decDKINS = gudtEtc(intRow_read).decDKINS_SYOHN
                     .decUKINS = 0 '登録時は未設定
                     ' 部門が無く税区分 9 のままの行は対象外のまま
-                    .intchkDelete = IIf(gudtEtc(i).intTax = 9, enmRowDelete.delete, enmRowDelete.none)
+                    .intchkDelete = IIf(gudtEtc(intRow_read).intTax = 9, enmRowDelete.delete, enmRowDelete.none)
                     .decBEFOR_DKIN = gudtEtc(intRow_read).decDKIN_SYOHN
                     .decBEFOR_UKIN = gudtEtc(intRow_read).decUKIN_SYOHN
                     .decBEFOR_TEIKA = gudtEtc(intRow_read).decTEIKA_SYOHN
