@@ -252,7 +252,7 @@ Partial Public Class frmMT0573
             Case F終了 'Fkey 終了(F1)
                 Me.Close()
             Case F中止 'F3
-                Call EnaledHist(True)    '伝票歴照会
+                Call EnabledHist(True)    '伝票歴照会
 
                 Call sub画面初期化(False) '画面の初期化
 
@@ -572,7 +572,7 @@ Partial Public Class frmMT0573
 
         Dim rtn As Boolean = False
         Dim frmB As frmMT0573_配信
-        Dim mintTenpo() As Integer
+        Dim intTenpo() As Integer
         Dim sMsg As String = ""
         Dim intMax As Integer
 
@@ -628,7 +628,7 @@ Partial Public Class frmMT0573
         End If
 
         intMax = frmB.mlstSelTenpo.Count
-        mintTenpo = frmB.mlstSelTenpo.ToArray 'Integer()
+        intTenpo = frmB.mlstSelTenpo.ToArray 'Integer()
 
         frmB = Nothing
 
@@ -639,7 +639,7 @@ Partial Public Class frmMT0573
         Me.Refresh()
 
         '各店舗の予約売価変更マスター(発注数字から情報を拾って Inert する
-        If fncUpSertTOKUBAI(mintTenpo) = False Then
+        If fncUpSertTOKUBAI(intTenpo) = False Then
             '失敗
             sMsg = "予約売価変更マスターの更新で失敗しました。 処理を中止します。"
 
@@ -652,7 +652,7 @@ Partial Public Class frmMT0573
         End If
 
         '各店舗の予約売価変更を削除する  (キーを送って FncDelete_Syori
-        If fncDelete対象店舗Data(mintTenpo) = False Then
+        If fncDelete対象店舗Data(intTenpo) = False Then
             '失敗
             sMsg = "予約売価変更の更新で失敗しました。 処理を中止します。"
 
@@ -677,14 +677,14 @@ Partial Public Class frmMT0573
         gobjBAIHN.mintTNMTNO = gintIni端末
         gobjBAIHN.mstrPGMID = gstrPGMID
 
-        rtn = gobjBAIHN.FncBAIHN_Insert_Syori(mintTenpo)
+        rtn = gobjBAIHN.FncBAIHN_Insert_Syori(intTenpo)
 
         ' Immediate apply runs only when the start date is today, the user answered Yes to the
         ' earlier question and the details were registered.
         If dtrRet = DialogResult.Yes AndAlso rtn Then
             '即時反映を行う
             mblnSokuHanei = True
-            fncExec_即時適用(mintTenpo)
+            fncExec_即時適用(intTenpo)
         End If
 
         If rtn Then
@@ -811,7 +811,7 @@ Partial Public Class frmMT0573
 
         Dim curPrice As Decimal
         Dim int部門CD As Integer      '--部門CD
-        Dim lng適用開始日 As Integer      '--適用開始日
+        Dim int適用開始日 As Integer      '--適用開始日
 
         Dim strMsg As String
         Dim str金額 As String
@@ -821,7 +821,7 @@ Partial Public Class frmMT0573
         str金額 = IIf(rbn定価.Checked, "[ 定価 ] の ", "[ 売単価 ] の ") ' 
         str値引率 = StrConv(Me.txt値引率.Text, VbStrConv.Wide)
 
-        lng適用開始日 = fncCheck_CInt(Me.txtSDate.Text)
+        int適用開始日 = fncCheck_CInt(Me.txtSDate.Text)
 
         If mrsMEISAI.MaxMRows <= 1 Then
             '登録データなし
@@ -868,7 +868,7 @@ Partial Public Class frmMT0573
                 If gbln定価_税抜 Then
                 Else
                     cur値引後売単価 = fncGet税抜額(cur値引後売単価, _
-                            gint端数処理, int部門CD, lng適用開始日)
+                            gint端数処理, int部門CD, int適用開始日)
                 End If
             End If
 
@@ -894,19 +894,19 @@ Partial Public Class frmMT0573
     '--------------------------------------------------------------------------
     Private Sub btnTaisyo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnTaisyo.Click
         ' 対象 clears the chkDelete box (False), and 対象外 sets it (True).
-        CheclTaisyo(False)
+        CheckTaisyo(False)
 
     End Sub
     '--------------------------------------------------------------------------
     '対象外ボタンが押された場合
     '--------------------------------------------------------------------------
     Private Sub btnTaisyoGai_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnTaisyoGai.Click
-        CheclTaisyo(True)
+        CheckTaisyo(True)
 
     End Sub
 
     '--------------------------------------------------------------------------
-    Private Sub CheclTaisyo(ByVal blnChk As Boolean)
+    Private Sub CheckTaisyo(ByVal blnChk As Boolean)
         '--------------------------------------------------------------------------
 
         Dim i As Integer

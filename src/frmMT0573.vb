@@ -118,7 +118,7 @@ Partial Class frmMT0573
     '備　考：
     '--------------------------------------------------------------------------------
     Private Sub frmMT0573_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        Dim vntRtn As Integer
+        Dim intRtn As Integer
         Dim strMSG As String = ""
 
         'DBを使用しないで初期値を設定する場合にインスタンスを生成
@@ -159,10 +159,10 @@ Partial Class frmMT0573
         'ASP.NET用 2011/06/23-----------------------------END
 
 
-        vntRtn = fncReadHandyIni()
+        intRtn = fncReadHandyIni()
         ' A negative result means the file is missing or invalid; loading still continues after
         ' the warning.
-        If vntRtn < 0 Then
+        If intRtn < 0 Then
             strMSG = "設定ファイル Handy_B.xmlが無いか、又は 設定内容が不正です。"
             MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If

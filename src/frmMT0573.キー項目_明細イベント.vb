@@ -26,7 +26,7 @@ Partial Public Class frmMT0573
 
     Private Sub txtTOKUBAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTOKUBAI.KeyDown
         Dim lng処理Ret As Long
-        Dim lng最大伝票数 As Integer
+        Dim int最大伝票数 As Integer
         '-----------------------------------------
         If e.KeyCode = Keys.[Home] Then
             lng処理Ret = fnc検索ByMasterGet(gESMaster.TENBETU, txtTOKUBAI_NM)
@@ -42,8 +42,8 @@ Partial Public Class frmMT0573
                 ' Enter or Tab loads an existing record only while the grid is empty. A count of 0
                 ' leaves the mode unchanged here; a new entry is started from the date field.
                 If mrsMEISAI.MaxMRows = 0 Then
-                    lng最大伝票数 = fncGetDenpCount()
-                    Select Case lng最大伝票数
+                    int最大伝票数 = fncGetDenpCount()
+                    Select Case int最大伝票数
                         Case -1
                         Case 0
                         Case Else
@@ -63,7 +63,7 @@ Partial Public Class frmMT0573
 
     Private Sub txtSDATE_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSDate.KeyDown
         Dim strMsg As String = ""
-        Dim lng最大伝票数 As Integer
+        Dim int最大伝票数 As Integer
         Dim intLoopCNT As Integer
         If e.KeyCode = Keys.[Home] Then
             subShowCalendar(sender)
@@ -82,7 +82,7 @@ Partial Public Class frmMT0573
         ' moving a past date to today or later unlocks editing. chkTekiyouSumi locks it again if
         ' the date is still not editable.
         If 0 < mrsMEISAI.MaxMRows Then
-            EnaledHist(True)
+            EnabledHist(True)
             If chkTekiyouSumi(1) = True Then
                 ' The new date is written into every detail record before the grid is redrawn, so
                 ' the saved rows carry the date shown in the header.
@@ -98,8 +98,8 @@ Partial Public Class frmMT0573
         ' The record count for store and sale code decides the mode. -1 means the read failed and
         ' the message is already shown, 0 starts a new entry, and any other count loads the
         ' existing one.
-        lng最大伝票数 = fncGetDenpCount()
-        Select Case lng最大伝票数
+        int最大伝票数 = fncGetDenpCount()
+        Select Case int最大伝票数
             Case -1     '既存で読めない場合
                 Exit Sub
             Case 0      '新規の処理
@@ -146,7 +146,7 @@ Partial Public Class frmMT0573
         chkTekiyouSumi = True
         ' Both sides are yyyyMMdd integers, so numeric order matches calendar order.
         If CInt(fcCheckDate(txtSDate.Text).Replace("/", "")) < CInt(Now.ToString("yyyyMMdd")) Then
-            EnaledHist(False)
+            EnabledHist(False)
             Select Case intMode
                 Case 1
                     strMsg = "過去適用日のデータは編集できません。" & vbNewLine & "適用日を本日以降に設定すると編集が可能になります。"
@@ -165,7 +165,7 @@ Partial Public Class frmMT0573
             End With
             blnRet = gobjBAIHN.FncData_Get_Hist()
             If 0 < gobjBAIHN.mintM_Raed_Max Then  'データ有り
-                EnaledHist(False)
+                EnabledHist(False)
                 Select Case intMode
                     Case 1
                         strMsg = "この売価変更データは実行済みです。編集はできません。"
@@ -183,7 +183,7 @@ Partial Public Class frmMT0573
     ''' The grid, F5, F7, F9, the run key and both 対象/対象外 buttons are always enabled or disabled
     ''' together.
     ''' </summary>
-    Private Sub EnaledHist(ByVal blnE As Boolean)
+    Private Sub EnabledHist(ByVal blnE As Boolean)
         mrsMEISAI.Enabled = blnE
         mblnFkeyUse(F取込HT) = blnE
         mblnFkeyUse(F商品選択) = blnE
@@ -210,23 +210,23 @@ Partial Public Class frmMT0573
     End Sub
 
     Private Function fncGetDenpCount() As Integer
-        Dim lng処理Ret As Integer
+        Dim int処理Ret As Integer
         Dim strMsg As String = ""
         With gobjBAIHN
             .mintKaisya = gintIni会社
             .mintTenpo = fncCheck_CInt(txtTenpo.Text)
             .mintCd = fncCheck_CInt(txtTOKUBAI.Text)
         End With
-        lng処理Ret = gobjBAIHN.FncGetCount
+        int処理Ret = gobjBAIHN.FncGetCount
         ' A negative count shows a message and is turned into -1, which callers treat as "stop".
-        If 0 > lng処理Ret Then
+        If 0 > int処理Ret Then
             strMsg = "予約番号のチェック エラー。"
         End If
         If strMsg <> "" Then
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return -1
         End If
-        Return lng処理Ret
+        Return int処理Ret
     End Function
     ''' <summary>
     ''' Checks the key fields in order: store (2), sale code (3), sale name (4), start date (5). It
@@ -525,9 +525,9 @@ Partial Public Class frmMT0573
 
     End Sub
     Private Sub mrsMEISAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
-        Dim intcol As Integer = mrsMEISAI.ActiveMRowIndex
+        Dim intRow As Integer = mrsMEISAI.ActiveMRowIndex
         ' Nothing is done when the grid has no active row.
-        If intcol < 0 Then GoTo mrsMEISAI_KeyDown_EXIT
+        If intRow < 0 Then GoTo mrsMEISAI_KeyDown_EXIT
         Select Case e.KeyCode
             Case Keys.Left
             Case Keys.Right

@@ -146,9 +146,9 @@ Partial Public Class frmMT0573
         Dim blnSuccess As Boolean        '取得結果
 
         Dim strMessegeBuf As String : strMessegeBuf = ""
-        Dim mclsHinmei As New clsSNAME.mclsSNAME
+        Dim objSNAME As New clsSNAME.mclsSNAME
 
-        With mclsHinmei
+        With objSNAME
             .mcnnMate = gobjCommDB.mcnnMate
             .mobjcommDB = gobjCommDB
         End With
@@ -188,24 +188,24 @@ Partial Public Class frmMT0573
                 'カラー
                 .Item(intMRow, "COLORNM").Value = ""
                 If gobjSYOHN.mudtSYOHN(0).mintCOLONO <> 0 Then
-                    With mclsHinmei
+                    With objSNAME
                         .mudtSNAME(0).mintKAISYA = gintIni会社
                         .mudtSNAME(0).mintMAIN = 8
                         .mudtSNAME(0).mlngSUB = gobjSYOHN.mudtSYOHN(0).mintCOLONO
                         If .fncその他名_get() = True Then
-                            mrsMEISAI.Item(intMRow, "COLORNM").Value = mclsHinmei.mudtSNAME(0).mstrNM
+                            mrsMEISAI.Item(intMRow, "COLORNM").Value = objSNAME.mudtSNAME(0).mstrNM
                         End If
                     End With
                 End If
                 'サイズ
                 .Item(intMRow, "SIZENM").Value = ""
                 If gobjSYOHN.mudtSYOHN(0).mintSIZENO <> 0 Then
-                    With mclsHinmei
+                    With objSNAME
                         .mudtSNAME(0).mintKAISYA = gintIni会社
                         .mudtSNAME(0).mintMAIN = 6
                         .mudtSNAME(0).mlngSUB = gobjSYOHN.mudtSYOHN(0).mintSIZENO
                         If .fncその他名_get() = True Then
-                            mrsMEISAI.Item(intMRow, "SIZENM").Value = mclsHinmei.mudtSNAME(0).mstrNM & "_" & gobjSYOHN.mudtSYOHN(0).mintSIZENO
+                            mrsMEISAI.Item(intMRow, "SIZENM").Value = objSNAME.mudtSNAME(0).mstrNM & "_" & gobjSYOHN.mudtSYOHN(0).mintSIZENO
                         End If
                     End With
                 End If
@@ -470,12 +470,12 @@ Partial Public Class frmMT0573
         '名称等
 
         Dim strJAN_NM As String
-        Dim mclsHinmei As New clsSNAME.mclsSNAME
+        Dim objSNAME As New clsSNAME.mclsSNAME
 
         strJAN_NM = ""
         intColor = 0
 
-        With mclsHinmei
+        With objSNAME
             .mcnnMate = gobjCommDB.mcnnMate
             .mobjcommDB = gobjCommDB
         End With
@@ -512,12 +512,12 @@ Partial Public Class frmMT0573
                 ' above; for colours 3, 3, 5 the names appear on the first and third rows.
                 If intColor <> gudtEtc(intRow).intColor Then
                     If gudtEtc(intRow).intColor <> 0 Then
-                        With mclsHinmei
+                        With objSNAME
                             .mudtSNAME(0).mintKAISYA = gintIni会社
                             .mudtSNAME(0).mintMAIN = 8
                             .mudtSNAME(0).mlngSUB = gudtEtc(intRow).intColor
                             If .fncその他名_get() = True Then
-                                mrsMEISAI.Item(intRowWork, "COLORNM").Value = mclsHinmei.mudtSNAME(0).mstrNM
+                                mrsMEISAI.Item(intRowWork, "COLORNM").Value = objSNAME.mudtSNAME(0).mstrNM
                             End If
                         End With
                     End If
@@ -527,12 +527,12 @@ Partial Public Class frmMT0573
                 mrsMEISAI.Item(intRowWork, "SIZENM").Value = ""
                 ' Unlike fncCell_JAN, the size number is not appended to the name here.
                 If gudtEtc(intRow).intSize <> 0 Then
-                    With mclsHinmei
+                    With objSNAME
                         .mudtSNAME(0).mintKAISYA = gintIni会社
                         .mudtSNAME(0).mintMAIN = 6
                         .mudtSNAME(0).mlngSUB = gudtEtc(intRow).intSize
                         If .fncその他名_get() = True Then
-                            mrsMEISAI.Item(intRowWork, "SIZENM").Value = mclsHinmei.mudtSNAME(0).mstrNM
+                            mrsMEISAI.Item(intRowWork, "SIZENM").Value = objSNAME.mudtSNAME(0).mstrNM
                         End If
                     End With
                 End If

@@ -45,7 +45,7 @@ Partial Public Class frmMT0573
     '**********************************************************************
     Private Function fncSetMeisaiArrayFromSyohn(ByVal objSyohn As frmMT2_SYOHN_SELECT.mFrmMT2_SYOHN_SELECT) As Integer
 
-        Dim lngIdx As Integer
+        Dim intIdx As Integer
         Dim intRow_read As Integer
         Dim strSMsg As String = ""
 
@@ -68,26 +68,26 @@ Partial Public Class frmMT0573
 
         ' intRow_read starts one below the current row count, so the first added product lands at
         ' index intCurrentMaxRow. Duplicates do not advance it, so the added rows stay contiguous.
-        For lngIdx = 0 To objSyohn.mintOutSYOHN_Max - 1
+        For intIdx = 0 To objSyohn.mintOutSYOHN_Max - 1
             '入力済みCheck（外部に切り出し）
-            If fncCheck_SameJan(objSyohn.mudtOutSYOHN(lngIdx).lngCD) = True Then
+            If fncCheck_SameJan(objSyohn.mudtOutSYOHN(intIdx).lngCD) = True Then
                 '同一JANが入力ずみなら行を加算しない
-                aryDelList.Add(objSyohn.mudtOutSYOHN(lngIdx).lngCD)
+                aryDelList.Add(objSyohn.mudtOutSYOHN(intIdx).lngCD)
             Else
                 '行数を加算
                 intRow_read = intRow_read + 1
 
                 '取得値セット
-                gudtEtc(intRow_read).strJAN_NM = objSyohn.mudtOutSYOHN(lngIdx).strSYOHNNM
-                gudtEtc(intRow_read).intBumon = objSyohn.mudtOutSYOHN(lngIdx).intBUMON
-                gudtEtc(intRow_read).intTax = objSyohn.mudtOutSYOHN(lngIdx).intTAX
+                gudtEtc(intRow_read).strJAN_NM = objSyohn.mudtOutSYOHN(intIdx).strSYOHNNM
+                gudtEtc(intRow_read).intBumon = objSyohn.mudtOutSYOHN(intIdx).intBUMON
+                gudtEtc(intRow_read).intTax = objSyohn.mudtOutSYOHN(intIdx).intTAX
                 ' A tax class of 9 is replaced by the department's sales tax class, looked up by
                 ' company and department.
                 If gudtEtc(intRow_read).intTax = 9 Then
                     '部門売上税区分再取得
                     ReDim gobjBumon.mudtBUMON(0)
                     gobjBumon.mudtBUMON(0).mintKAISYA = gintIni会社
-                    gobjBumon.mudtBUMON(0).mintCD = objSyohn.mudtOutSYOHN(lngIdx).intBUMON
+                    gobjBumon.mudtBUMON(0).mintCD = objSyohn.mudtOutSYOHN(intIdx).intBUMON
                     If gobjBumon.fnc部門_get = True Then
                         gudtEtc(intRow_read).intTax = gobjBumon.mudtBUMON(0).mintURITAX
                     Else
@@ -99,19 +99,19 @@ Partial Public Class frmMT0573
                         gudtMeisai(intRow_read).intchkDelete = enmRowDelete.delete
                     End If
                 End If
-                gudtEtc(intRow_read).intMaker = objSyohn.mudtOutSYOHN(lngIdx).intMAKER
-                gudtEtc(intRow_read).strHinban = objSyohn.mudtOutSYOHN(lngIdx).strHINBAN
-                gudtEtc(intRow_read).intColor = objSyohn.mudtOutSYOHN(lngIdx).intCOLOR
-                gudtEtc(intRow_read).intSize = objSyohn.mudtOutSYOHN(lngIdx).intSIZE
-                gudtEtc(intRow_read).intClass = objSyohn.mudtOutSYOHN(lngIdx).intCLASS
-                gudtEtc(intRow_read).decDKIN_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decDKINZ
-                gudtEtc(intRow_read).decUKIN_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decUKINZ
-                gudtEtc(intRow_read).decDKINS_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decDKINS   '現行外税取込み
-                gudtEtc(intRow_read).decUKINS_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decUKINS   '登録時のみ外税取込み
-                gudtEtc(intRow_read).decTEIKA_SYOHN = objSyohn.mudtOutSYOHN(lngIdx).decTEIKA
+                gudtEtc(intRow_read).intMaker = objSyohn.mudtOutSYOHN(intIdx).intMAKER
+                gudtEtc(intRow_read).strHinban = objSyohn.mudtOutSYOHN(intIdx).strHINBAN
+                gudtEtc(intRow_read).intColor = objSyohn.mudtOutSYOHN(intIdx).intCOLOR
+                gudtEtc(intRow_read).intSize = objSyohn.mudtOutSYOHN(intIdx).intSIZE
+                gudtEtc(intRow_read).intClass = objSyohn.mudtOutSYOHN(intIdx).intCLASS
+                gudtEtc(intRow_read).decDKIN_SYOHN = objSyohn.mudtOutSYOHN(intIdx).decDKINZ
+                gudtEtc(intRow_read).decUKIN_SYOHN = objSyohn.mudtOutSYOHN(intIdx).decUKINZ
+                gudtEtc(intRow_read).decDKINS_SYOHN = objSyohn.mudtOutSYOHN(intIdx).decDKINS   '現行外税取込み
+                gudtEtc(intRow_read).decUKINS_SYOHN = objSyohn.mudtOutSYOHN(intIdx).decUKINS   '登録時のみ外税取込み
+                gudtEtc(intRow_read).decTEIKA_SYOHN = objSyohn.mudtOutSYOHN(intIdx).decTEIKA
 
                 With gudtMeisai(intRow_read)
-                    .lngJAN = objSyohn.mudtOutSYOHN(lngIdx).lngCD
+                    .lngJAN = objSyohn.mudtOutSYOHN(intIdx).lngCD
                     .intSTRDATE = fncCheck_CInt(txtSDate.Text)
                     .decDKIN = gudtEtc(intRow_read).decDKIN_SYOHN
                     .decUKIN = 0 '登録時は未設定
@@ -274,14 +274,14 @@ Partial Public Class frmMT0573
 
     Private Function fncCheck_SameJan(ByVal lngJan As Long) As Boolean
 
-        Dim lngIdx As Integer
+        Dim intIdx As Integer
 
         fncCheck_SameJan = False
 
         ' Only rows already in mrsMEISAI are compared. With no rows, the result is False.
-        For lngIdx = 0 To mrsMEISAI.MaxMRows - 1
+        For intIdx = 0 To mrsMEISAI.MaxMRows - 1
 
-            If lngJan = CLng(mrsMEISAI(lngIdx, "JAN").Value) Then
+            If lngJan = CLng(mrsMEISAI(intIdx, "JAN").Value) Then
                 '入力ずみ
                 fncCheck_SameJan = True
                 Exit For

@@ -234,14 +234,14 @@ Module modMyTool
     Public Sub subShowCalendar(ByVal sender As Object)
 
         ' Throws if sender is not a Control.
-        Dim mTextbox As System.Windows.Forms.Control = CType(sender, Control)
+        Dim ctlTextbox As System.Windows.Forms.Control = CType(sender, Control)
 
-        If mTextbox.Enabled Then
+        If ctlTextbox.Enabled Then
 
             mFrmMCalender.ShowDialog()
             ' The text is changed only when the calendar reports a chosen date.
             If mFrmMCalender.mblnOutFlag Then
-                mTextbox.Text = Format(mFrmMCalender.mdtmOutDate, "yyyy/MM/dd")
+                ctlTextbox.Text = Format(mFrmMCalender.mdtmOutDate, "yyyy/MM/dd")
             End If
         End If
 
