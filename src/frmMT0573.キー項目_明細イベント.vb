@@ -321,40 +321,6 @@ Partial Public Class frmMT0573
         mctrlKey(KeyCtrl.予約番号).Focus()
         mblnChk_Cancel = False
     End Sub
-    ''' <summary>
-    ''' Expands a short date entry by borrowing the missing leading digits from today's yyyyMMdd.
-    ''' Returns "yyyy/MM/dd", or an empty string when the result is not a real date; callers test
-    ''' for "".
-    ''' </summary>
-    Private Function fcCheckDate(ByVal strValue As String) As String
-        Dim intADDvalue As Integer
-        Dim strSYSdate As String = String.Empty
-        Dim strDate As String = strValue.Replace("/", "")
-        strSYSdate = Format(Now, "yyyyMMdd")
-        If strDate = "" Then
-            strDate = strSYSdate
-        End If
-        ' With 1-2 digits, today's year and month are kept, so "7" becomes yyyyMM07. With 3-4
-        ' digits, today's year is kept. With 5-6 digits, the first two digits of today's year are
-        ' put in front. With 7 digits, the first digit of today's year is put in front. Any other
-        ' length leaves intADDvalue at 0, which fails the IsDate check.
-        Select Case Len(strDate)
-            Case 1, 2
-                intADDvalue = CInt(strSYSdate.Substring(0, 6)) * 100 + CInt(strDate)
-            Case 3, 4
-                intADDvalue = CInt(strSYSdate.Substring(0, 4)) * 10000 + CInt(strDate)
-            Case 5, 6
-                intADDvalue = CInt(strSYSdate.Substring(0, 2)) * 1000000 + CInt(strDate)
-            Case 7
-                intADDvalue = CInt(strSYSdate.Substring(0, 1)) * 10000000 + CInt(strDate)
-            Case 8
-                intADDvalue = CInt(strDate)
-        End Select
-        If IsDate(Format(intADDvalue, "####/##/##")) Then
-            Return Format(intADDvalue, "####/##/##")
-        End If
-        Return ""
-    End Function
     Private Sub HeddaControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSDate.GotFocus, txtTenpo.GotFocus, txtTOKUBAI.GotFocus, txtTOKUBAI_NM.GotFocus
         ' The one-shot flag keeps the current guide message once, then resets.
         If gblnFlgGuidMsg残す Then gblnFlgGuidMsg残す = False : Exit Sub
