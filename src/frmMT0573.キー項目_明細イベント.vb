@@ -143,9 +143,10 @@ Partial Public Class frmMT0573
     Private Function chkTekiyouSumi(ByVal intMode As Integer) As Boolean
         Dim strMsg As String = ""
         Dim blnRet As Boolean
+        Dim intSDate As Integer = CInt(fcCheckDate(txtSDate.Text).Replace("/", ""))
         chkTekiyouSumi = True
         ' Both sides are yyyyMMdd integers, so numeric order matches calendar order.
-        If CInt(fcCheckDate(txtSDate.Text).Replace("/", "")) < CInt(Now.ToString("yyyyMMdd")) Then
+        If intSDate < CInt(Now.ToString("yyyyMMdd")) Then
             EnabledHist(False)
             Select Case intMode
                 Case 1
@@ -156,12 +157,12 @@ Partial Public Class frmMT0573
             End Select
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             chkTekiyouSumi = False
-        ElseIf CInt(fcCheckDate(txtSDate.Text).Replace("/", "")) = CInt(Now.ToString("yyyyMMdd")) Then
+        ElseIf intSDate = CInt(Now.ToString("yyyyMMdd")) Then
             With gobjBAIHN
                 .mintKaisya = gintIni会社
                 .mintTenpo = fncCheck_CInt(txtTenpo.Text)
                 .mintCd = fncCheck_CInt(txtTOKUBAI.Text)
-                .mintStartDate = CInt(fcCheckDate(txtSDate.Text).Replace("/", ""))
+                .mintStartDate = intSDate
             End With
             blnRet = gobjBAIHN.FncData_Get_Hist()
             If 0 < gobjBAIHN.mintM_Raed_Max Then  'データ有り
